@@ -489,7 +489,6 @@ Public Class Elem2DDraw
 		gr.DrawString(Title, font1, myBrush, 20, 20)
 		' The bitmap is always squeezed into 600x450, even when the full-screen one is larger.
 		gr.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
-		gr.Dispose()
 	End Sub
 
 	Private Sub Elem2DDraw_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown

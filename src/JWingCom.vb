@@ -1485,6 +1485,15 @@ LL1:
     End Sub
 
     ''' <summary>
+    ''' True when the box holds a number; otherwise a message names the field by its label.
+    ''' </summary>
+    Public Function NumCheck(ByVal tb As TextBox, ByVal lb As Label) As Boolean
+        If IsNumeric(tb.Text) Then Return True
+        MsgBox(lb.Text + "に数値を入力してください！", MsgBoxStyle.OkOnly, "入力エラー")
+        Return False
+    End Function
+
+    ''' <summary>
     ''' A missing or short file keeps the current values, and errors are ignored. n1 is set only
     ''' after FileOpen succeeds, so only an opened file is closed.
     ''' </summary>

@@ -206,35 +206,44 @@ Public Class JWingMenu
         End If
         UseFileAIn()
         UFileAtreat()
+        ' Both recent lists are the analysis data files, so UFileB is UFileA's list.
+        UFileB = UFileA
+        UFileBtreat()
     End Sub
-    Private Sub UseFileA1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA1.Click
         UFileAOpen(1)
     End Sub
 
-    Private Sub UseFileA2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA2.Click
         UFileAOpen(2)
     End Sub
 
-    Private Sub UseFileA3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA3.Click
         UFileAOpen(3)
     End Sub
 
-    Private Sub UseFileA4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA4.Click
         UFileAOpen(4)
     End Sub
 
-    Private Sub UseFileA5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA5.Click
         UFileAOpen(5)
     End Sub
 
-    Private Sub UseFileA6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseFileA6.Click
         UFileAOpen(6)
     End Sub
 
-    Private Sub UseFileA_Popup(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub UseFileA_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Popup
         ' The list is rebuilt only when KnewUFileA marks it as changed.
         If KnewUFileA > 0 Then
             UFileAtreat()
+        End If
+    End Sub
+
+    Private Sub UseFileB_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem3.Popup
+        If KnewUFileB > 0 Then
+            UFileBtreat()
         End If
     End Sub
 
@@ -266,7 +275,7 @@ Public Class JWingMenu
 
     End Sub
 
-    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
         If MenuItem14.Checked = True Then
             MenuItem14.Checked = False
             KdataBackup = 0
@@ -360,7 +369,7 @@ Public Class JWingMenu
         If Kreq = 7 Then
             Exit Sub
         End If
-        Dim PotFlowCalc As New PotFlowCalc
+        Dim PotFlowCalc As New JWingCal3
         PotFlowCalc.Show()
     End Sub
 

@@ -1525,7 +1525,6 @@ Public Class JWingPos3
         ' Prints the unscaled image stretched to 720×450 whatever the picture size; screen zoom
         ' and pan are not included.
         gf.DrawImage(PictureBox1.Image, 20, ypos, 720, 450)
-        gf.Dispose()
     End Sub
 
     Private Sub RadioButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.Click

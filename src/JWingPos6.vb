@@ -858,7 +858,6 @@ Public Class JWingPos6
 
         ' Prints the bitmap at a fixed 600 by 450, below the title at y 20 and the label at y 40.
         gr.DrawImage(PictureBox1.Image, 20, i, 600, 450)
-        gr.Dispose()
 
     End Sub
 

@@ -295,7 +295,6 @@ Public Class JWingSDraw
         ' Prints the unzoomed, unpanned bitmap. In the full-screen layout it is scaled down into
         ' 610x450.
         gr.DrawImage(PictureBox1.Image, 20, 60, 610, 450)
-        gr.Dispose()
     End Sub
 
     Private Sub JWingSDraw_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
