@@ -1,5 +1,7 @@
 Public Class JWingPost
     Dim KfileOK As Integer
+    Dim Xmesh(), Ymesh() As Single
+    Dim Nmesh As Integer
     ''' <summary>
     ''' Reads value kv (1 potential, 2 stream function, 3 speed, 4 pressure) of every node from the
     ''' block of Fy that KindSpace chooses into Tfp(1..Npoint); Tfp(0) is left for JWingPos3.
@@ -57,9 +59,9 @@ Public Class JWingPost
 
     ''' <summary>
     ''' Puts the wing surface, the first node of each radial line of XT, YT, into X, Y and Npoint
-    ''' after keeping the mesh in xs, ys and ns; sets the axis limits to its extent and WingLen.
+    ''' after keeping the mesh in Xmesh, Ymesh and Nmesh; sets the axis limits to its extent and WingLen.
     ''' </summary>
-    Private Sub WingOutline(ByRef xs() As Single, ByRef ys() As Single, ByRef ns As Integer)
+    Private Sub WingOutline()
         Dim n1, nb As Integer
 
         KindSpace = 2
@@ -68,7 +70,7 @@ Public Class JWingPost
         nb = 8 * n1
         Dim xo(nb), yo(nb) As Single
         CircleMesh2(n1, nb, ThetaS, XC2, YC2, RC2, xo, yo)
-        xs = X : ys = Y : ns = Npoint
+        Xmesh = X : Ymesh = Y : Nmesh = Npoint
         X = xo : Y = yo : Npoint = nb
         XaxisMin = X(1) : XaxisMax = X(1)
         YaxisMin = Y(1) : YaxisMax = Y(1)
@@ -84,7 +86,6 @@ Public Class JWingPost
     End Sub
 
     Private Sub JWingPost_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim xs(), ys() As Single, ns As Integer
         Dim s As String, Pban As String = ""
 
         Label1.Text = Title
@@ -114,7 +115,7 @@ Public Class JWingPost
                 Loop
                 FileClose(nf)
             Case 3
-                WingOutline(xs, ys, ns)
+                WingOutline()
                 KfileOK = 0
                 FileName(Fy, Pban)
                 SaveFileDialog1.Filter = "すべてのファイル(*.*)|*.*|データファイル(*.dat)|*.dat"
@@ -124,14 +125,14 @@ Public Class JWingPost
                 If KfileOK > 0 Then
                     DfileOut2(SaveFileDialog1.FileName)
                 End If
-                X = xs : Y = ys : Npoint = ns
+                X = Xmesh : Y = Ymesh : Npoint = Nmesh
                 Me.Close()
             Case 4
-                WingOutline(xs, ys, ns)
+                WingOutline()
                 KindSDraw = 1
                 Dim JWingSDraw As New JWingSDraw
                 JWingSDraw.ShowDialog()
-                X = xs : Y = ys : Npoint = ns
+                X = Xmesh : Y = Ymesh : Npoint = Nmesh
                 Me.Close()
         End Select
     End Sub
