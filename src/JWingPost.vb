@@ -13,11 +13,8 @@ Public Class JWingPost
 
         ReDim Tfp(Npoint)
         FileOpen(nf, Fy, OpenMode.Input)
-        If KindSpace = 1 Then
-            Do : Input(nf, s) : Loop While s <> "＜計算空間の結果出力＞"
-        Else
-            Do : Input(nf, s) : Loop While s <> "＜物理空間の結果出力＞"
-        End If
+        Dim head As String = If(KindSpace = 1, "＜計算空間の結果出力＞", "＜物理空間の結果出力＞")
+        Do : Input(nf, s) : Loop While s <> head
         Input(nf, s)
         ' Each row is node, potential, stream function, u, v, pressure.
         For ip = 1 To Npoint
