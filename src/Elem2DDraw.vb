@@ -11,6 +11,7 @@ Public Class Elem2DDraw
 	Dim Xm0 As Single, Ym0 As Single
 	Dim Xm1 As Single, Ym1 As Single
 	Dim Xmb As Single, Ymb As Single
+	Dim Xms As Single, Yms As Single
 	Dim Xmove As Single, Ymove As Single
 	Dim XYfocus As Rectangle
 
@@ -55,6 +56,7 @@ Public Class Elem2DDraw
 		End If
 		DrawAreaSet()
 		' The bitmap has to match the new box size.
+		PicImage.Dispose()
 		PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 		InitDrawExe()
 	End Sub
@@ -179,6 +181,7 @@ Public Class Elem2DDraw
 		yy2 = JWingCom.YC2 - JWingCom.RC2
 		XYCalc2(xx2, yy2)
 		gr.DrawEllipse(Pens.Red, xx1, yy1, xx2 - xx1, yy2 - yy1)
+		font1.Dispose() : font2.Dispose() : font3.Dispose() : myBrush.Dispose() : myBrush2.Dispose()
 		System.Windows.Forms.Application.DoEvents()
 	End Sub
 
@@ -316,14 +319,20 @@ Public Class Elem2DDraw
 				If (e.X > 0 And e.Y > 0) And (e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
 					Xmb = e.X
 					Ymb = e.Y
+					' Xms, Yms keep the press point; both corners start there, so a click without a
+					' drag selects nothing.
+					Xms = Xmb : Yms = Ymb
 					JWingCom.Xmouse(1) = Xmb
 					JWingCom.Ymouse(1) = Ymb
+					JWingCom.Xmouse(2) = Xmb : JWingCom.Ymouse(2) = Ymb
 					KmouseDrag = 1
 				End If
 			Case Windows.Forms.MouseButtons.Middle
 				If (e.X > 0 And e.Y > 0) And (e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
 					Xm0 = e.X
 					Ym0 = e.Y
+					' A release without a move then adds nothing to the pan.
+					Xm1 = Xm0 : Ym1 = Ym0
 				End If
 			Case Windows.Forms.MouseButtons.Right
 				' Undoes the zoom and pan to get bitmap pixels. With DrawRatio 2 and Xmove 100, a
@@ -359,6 +368,8 @@ Public Class Elem2DDraw
 					Ymb = e.Y
 					JWingCom.Xmouse(2) = Xmb
 					JWingCom.Ymouse(2) = Ymb
+					' The corners are sorted from the press point each time, so it is never lost.
+					JWingCom.Xmouse(1) = Xms : JWingCom.Ymouse(1) = Yms
 					If JWingCom.Xmouse(1) > JWingCom.Xmouse(2) Then
 						k = JWingCom.Xmouse(1)
 						JWingCom.Xmouse(1) = JWingCom.Xmouse(2)
@@ -441,6 +452,7 @@ Public Class Elem2DDraw
 				ReDrawExe()
 			Else
 				InitFlag = 0
+				PicImage.Dispose()
 				PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 				InitDrawExe()
 			End If
@@ -489,6 +501,7 @@ Public Class Elem2DDraw
 		gr.DrawString(Title, font1, myBrush, 20, 20)
 		' The bitmap is always squeezed into 600x450, even when the full-screen one is larger.
 		gr.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
+		font1.Dispose() : font2.Dispose() : myBrush.Dispose()
 	End Sub
 
 	Private Sub Elem2DDraw_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -551,14 +564,15 @@ Public Class Elem2DDraw
 
 	Private Sub Elem2DDraw_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
 		Dim gr As System.Drawing.Graphics
-		' Skipped until the first draw has finished. InitFlag 0 during the redraw makes the range
-		' fit the new size.
-		If InitFlag > 0 Then
+		' Skipped until the first draw has finished, and when the window was only moved. InitFlag 0
+		' during the redraw makes the range fit the new size.
+		If InitFlag > 0 And PictureBox1.Size <> New Size(Me.ClientSize.Width - 176, Me.ClientSize.Height - 104) Then
 			' The minimum size equals the standard-mode size.
 			If Me.Width < 792 Then Me.Width = 792
 			If Me.Height < 595 Then Me.Height = 595
 			PictureBox1.Size = New Size(Me.ClientSize.Width - 176, Me.ClientSize.Height - 104)
 			InitFlag = 0
+			PicImage.Dispose()
 			PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 			PictureBox1.Image = PicImage
 			gr = Graphics.FromImage(PictureBox1.Image)

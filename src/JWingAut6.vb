@@ -7,11 +7,16 @@ Public Class JWingAut6
             FileName(Fspec, fxx)
             fxx = fxx + ".bak"
             ' File.Copy does not overwrite, so an existing backup is deleted first or the copy
-            ' would throw.
-            If System.IO.File.Exists(fxx) Then
-                System.IO.File.Delete(fxx)
-            End If
-            System.IO.File.Copy(Fspec, fxx)
+            ' would throw. A folder that cannot take the backup, e.g. a read-only one, only gets a
+            ' message and the file is still read.
+            Try
+                If System.IO.File.Exists(fxx) Then
+                    System.IO.File.Delete(fxx)
+                End If
+                System.IO.File.Copy(Fspec, fxx)
+            Catch ex As Exception
+                MsgBox("バックアップファイルを作成できません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            End Try
         End If
         Try
             SpecFileInput(Fspec, ix)
@@ -22,6 +27,7 @@ Public Class JWingAut6
             ' set can still be closed here.
             FileClose(ix)
             MsgBox("元データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            KfileOK = 0
             Me.Close()
         End Try
 
@@ -44,15 +50,24 @@ Public Class JWingAut6
     Private Sub SpecFileOut(ByVal fxx As String)
         Dim ii As Integer
 
-        ii = FreeFile()
-        FileOpen(ii, fxx, OpenMode.Output)
-        WriteLine(ii, Title)
-        WriteLine(ii, "基本円の半径a", RC)
-        WriteLine(ii, "第２円中心のX座標", XC2)
-        WriteLine(ii, "第２円中心のY座標", YC2)
-        WriteLine(ii, "計算空間辺の長さ倍率", NCalS)
-        WriteLine(ii, "計算空間辺の分割数", NX)
-        FileClose(ii)
+        Try
+            ii = FreeFile()
+            FileOpen(ii, fxx, OpenMode.Output)
+            WriteLine(ii, Title)
+            WriteLine(ii, "基本円の半径a", RC)
+            WriteLine(ii, "第２円中心のX座標", XC2)
+            WriteLine(ii, "第２円中心のY座標", YC2)
+            WriteLine(ii, "計算空間辺の長さ倍率", NCalS)
+            WriteLine(ii, "計算空間辺の分割数", NX)
+            FileClose(ii)
+        Catch ex As Exception
+            ' As in SpecFileIn, the file number is closed and KfileOK cleared, so the caller
+            ' neither marks the data saved nor records the file.
+            FileClose(ii)
+            MsgBox("データをファイルへ保存できません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            KfileOK = 0
+            Exit Sub
+        End Try
 
         MsgBox("データをファイルへ保存しました。", MsgBoxStyle.OkOnly, "ファイル保存完了")
     End Sub
@@ -87,6 +102,7 @@ Public Class JWingAut6
                 Catch ex As Exception
                     MsgBox("指定されたデータファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
                     Me.Close()
+                    Exit Sub
                 End Try
             End If
         Else
@@ -104,10 +120,11 @@ Public Class JWingAut6
 
             Else
                 SpecFileOut(Fspec)
-                KdataChange1 = 0
+                If KfileOK > 0 Then KdataChange1 = 0
 
             End If
-            TmpFileOut()
+            ' A failed read or save has cleared KfileOK, so the temp file keeps the last good names.
+            If KfileOK > 0 Then TmpFileOut()
 
         End If
         Me.Close()

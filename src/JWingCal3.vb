@@ -581,12 +581,13 @@ Public Class JWingCal3
         ' 秒から時間への変換
         '
         Dim h, ms As Single
+        ' Seconds are rounded up before the split, so they roll over into minutes. E.g. 3725.3 s
+        ' gives h = 1, ms = 2 and rsec = 6.
+        rsec = Math.Ceiling(rsec)
         h = Int(rsec / 3600)
         rsec = rsec - h * 3600
         ms = Int(rsec / 60)
-        ' Seconds are rounded up by one. E.g. 3725.3 s gives h = 1, ms = 2 and rsec = CInt(6.3) =
-        ' 6.
-        rsec = CInt(rsec + 1 - ms * 60)
+        rsec = rsec - ms * 60
         tima = Str(h) + "h" + Str(ms) + "min" + Str(rsec) + "s"
     End Sub
     Private Function TimeLap(ByVal date1 As Date, ByVal date2 As Date) As Single
@@ -652,8 +653,23 @@ Public Class JWingCal3
         ' with Press.
         Call ForceCalc(ForceX, ForceY, NNelem, PressT, XT, YT)
         Call ForceCalc(ForceXI, ForceYI, NNelem, Press, X, Y)
+        ' The circle-plane stream comes in at Alpha, so that force is turned back by Alpha, as
+        ' RotateBack turns the wing, into drag along the stream and lift across it.
+        Dim ca As Single = Math.Cos(3.141593F * Alpha / 180), sa As Single = Math.Sin(3.141593F * Alpha / 180)
+        Dim fxi As Single = ForceXI
+        ForceXI = fxi * ca + ForceYI * sa
+        ForceYI = ForceYI * ca - fxi * sa
         ForceLiftI = ForceStD()
-        Call ResFile()
+        Try
+            Call ResFile()
+        Catch ex As Exception
+            ' Fy could not be written, e.g. before any data file was saved or in a read-only folder.
+            FileClose(Kfile)
+            MsgBox("計算結果をファイルへ出力できません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            g1.Dispose()
+            Me.Close()
+            Exit Sub
+        End Try
         Call TimCal(1, tiis)
         outt = "END   " + tiis
         ' Kfile was opened in ResFile and is still open here.

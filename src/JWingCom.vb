@@ -210,7 +210,7 @@ Module JWingCom
                     Next i
                 Else
                     ' Otherwise the corner positions k2 and n3 of ie are passed on, and
-                    ' ElemSearchS looks up the element that holds both of those nodes as corners.
+                    ' ElemSearchS looks up the other element that holds both of those nodes as corners.
                     newp(1) = k2
                     newp(2) = n3
                     ElemSearchS(ie, newp, Nelems, newe)
@@ -639,23 +639,31 @@ Module JWingCom
         Dim ip, nf As Integer
         Dim ss As String
 
-        nf = FreeFile()
-        FileOpen(nf, fxx, OpenMode.Output)
+        Try
+            nf = FreeFile()
+            FileOpen(nf, fxx, OpenMode.Output)
 
-        WriteLine(nf, "プログラム名", "JoukoWingData")
-        WriteLine(nf, Title)
-        WriteLine(nf, "節点数", Npoint)
+            WriteLine(nf, "プログラム名", "JoukoWingData")
+            WriteLine(nf, Title)
+            WriteLine(nf, "節点数", Npoint)
 
-        ss = "節点データ（節点番号、Ｘ座標、Ｙ座標）"
-        WriteLine(nf, ss)
-        For ip = 1 To Npoint
-            ss = Str(ip) + ",   " + Str(X(ip)) + ",   " + Str(Y(ip))
-            PrintLine(nf, ss)
-        Next ip
+            ss = "節点データ（節点番号、Ｘ座標、Ｙ座標）"
+            WriteLine(nf, ss)
+            For ip = 1 To Npoint
+                ss = Str(ip) + ",   " + Str(X(ip)) + ",   " + Str(Y(ip))
+                PrintLine(nf, ss)
+            Next ip
 
-        WriteLine(nf, "翼弦長", WingLen)
+            WriteLine(nf, "翼弦長", WingLen)
 
-        FileClose(nf)
+            FileClose(nf)
+        Catch ex As Exception
+            ' The caller goes on to put the mesh back, so a file that cannot be written only
+            ' gets a message.
+            FileClose(nf)
+            MsgBox("データをファイルへ保存できません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            Exit Sub
+        End Try
 
         ss = "データをファイルへ保存しました。"
         MsgBox(ss, , "ファイル保存完了")
@@ -714,6 +722,7 @@ Module JWingCom
         gr.DrawString(aa, fn, Brushes.White, x1, y1)
 
         gr.DrawString(aa, fn, Brushes.Purple, xb, yb)
+        fn.Dispose()
 
     End Sub
 
@@ -1344,10 +1353,10 @@ LL1:
     End Sub
 
     ''' <summary>
-    ''' Finds the first element, scanning from 1, whose corner positions 1, 3, 5, 7 hold both nodes
-    ''' at positions k1buf(1) and k1buf(2) of element ie. It returns that element in neb and their
-    ''' corner positions within it in k2buf. If nothing matches, neb and k2buf keep their incoming
-    ''' values.
+    ''' Finds the first element other than ie, scanning from 1, whose corner positions 1, 3, 5, 7
+    ''' hold both nodes at positions k1buf(1) and k1buf(2) of element ie. It returns that element
+    ''' in neb and their corner positions within it in k2buf. If nothing matches, neb and k2buf
+    ''' keep their incoming values.
     ''' </summary>
     Private Sub ElemSearchS(ByVal ie As Integer, ByRef k1buf() As Integer, ByRef neb As Integer, ByRef k2buf() As Integer)
 
@@ -1366,7 +1375,7 @@ LL1:
                     If n1 = ipe(i) Then : ick = ick + 1 : End If
                 Next i
             Next np
-            If ick = 2 Then
+            If ick = 2 And ie1 <> ie Then
                 neb = ie1 : Exit For
             End If
         Next ie1
@@ -1383,14 +1392,14 @@ LL1:
     End Sub
 
     ''' <summary>
-    ''' Cuts at the first period anywhere in fxx, so a.b.dat gives a, and a period in a folder name
-    ''' cuts there.
+    ''' Cuts at the first period after the last folder separator, so a.b.dat gives a, and a period
+    ''' in a folder name is kept.
     ''' </summary>
     Public Sub FileName(ByVal fxx As String, ByRef fxb As String)
 
         Dim i As Integer
 
-        i = InStr(fxx, ".")
+        i = InStr(InStrRev(Replace(fxx, "\", "/"), "/") + 1, fxx, ".")
         If i > 0 Then
             fxb = Left(fxx, i - 1)
         Else
@@ -1580,6 +1589,7 @@ LL1:
                 Next ipp
             End If
         Next ie
+        fn.Dispose() : fn2.Dispose() : br.Dispose()
 
     End Sub
 
@@ -1639,6 +1649,7 @@ LL1:
         Next ip
 
         gr.FillPolygon(br, pts)
+        br.Dispose()
         If kind > 0 Then
             gr.DrawPolygon(Drawing.Pens.Black, pts)
         End If
@@ -2066,7 +2077,7 @@ LL1:
     End Sub
 
     ''' <summary>
-    ''' Moves the name in UFileA(0) to the head of slots 1 to 6 and saves. If it is in slots 2 to 6,
+    ''' Moves the name in UFileA(0) to the head of slots 1 to 6 and saves. If it is in slots 1 to 6,
     ''' the entries before it shift down over it, so A, B, C plus B gives B, A, C. Otherwise
     ''' everything shifts and slot 6 drops off.
     ''' </summary>
@@ -2077,7 +2088,7 @@ LL1:
 
         ick = 0
 
-        For ic = 2 To 6
+        For ic = 1 To 6
             If UFileA(ic) = UFileA(0) Then
                 For i = ic - 1 To 0 Step -1
                     UFileA(i + 1) = UFileA(i)

@@ -13,6 +13,10 @@ Public Class JWingPos3
     Dim Num1, Num2 As Integer
     Dim DrawRatio As Single
     Dim Xm0, Ym0, Xm1, Ym1, Xmb, Ymb, Xmove, Ymove As Single
+    ''' <summary>
+    ''' The left-button press point, which stays one corner of the frame while dragging.
+    ''' </summary>
+    Dim Xms, Yms As Single
     ''''''''''''''''''''''''負の拡大・縮小はない''''''''''''''''''''''''''''''''''''
     Dim XYfocus As Rectangle
     ''' <summary>
@@ -74,15 +78,15 @@ Public Class JWingPos3
 
     End Sub
     ''' <summary>
-    ''' Ignored until the first draw. Keeps the form no smaller than the standard 912×603,
-    ''' recomputes ranges and header, and resets zoom and pan.
+    ''' Ignored until the first draw and when the window was only moved. Keeps the form no smaller
+    ''' than the standard 912×603, recomputes ranges and header, and resets zoom and pan.
     ''' </summary>
     Private Sub JWingPos3_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
-        If InitFlag > 0 Then
+        If InitFlag > 0 And PictureBox1.Size <> New Size(Me.ClientSize.Width - 176, Me.ClientSize.Height - 112) Then
             If Me.Width < 912 Then Me.Width = 912
             If Me.Height < 603 Then Me.Height = 603
             PictureBox1.Size = New Size(Me.ClientSize.Width - 176, Me.ClientSize.Height - 112)
-            InitFlag = 0 : PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+            InitFlag = 0 : PicImage.Dispose() : PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
             Dim gr As Graphics = Graphics.FromImage(PictureBox1.Image)
             DrawAreaSet() : gr.Clear(Color.White) : DrawExecute(gr)
@@ -201,6 +205,7 @@ Public Class JWingPos3
         ' Keeps the two remaining crossings in ascending edge order, the order that QuadRangle and
         ' the matching against the previous line expect.
         If Ksnum(1) > Ksnum(2) Then Call SideChange(1, 2)
+        pen1.Dispose()
 
     End Sub
 
@@ -629,6 +634,7 @@ Public Class JWingPos3
                 JWingCom.Ydraw(1) = Ybuf(1) : JWingCom.Ydraw(2) = Ybuf(2) : JWingCom.Ydraw(3) = Ybuf(3)
                 JWingCom.PaintExe(gr, 3, colorx, 0)
             End If
+            pen1.Dispose()
         Next kst
 
     End Sub
@@ -731,6 +737,7 @@ Public Class JWingPos3
                 gr.DrawString(LabelStr, axfont, Brushes.Black, lhex, ypixstart)
             End If
             ypixb = ypix
+            pen1.Dispose()
         Next kk
 
         For kn = k1 To k2            '要素開始
@@ -790,6 +797,7 @@ Public Class JWingPos3
                 Next kk          '四分割要素の処理
             End If
         Next kn          '要素終了
+        axfont.Dispose()
 
     End Sub
 
@@ -922,6 +930,7 @@ Public Class JWingPos3
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(k1n), Yside(k1n), _
                         Xside(k2n), Yside(k2n))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -941,6 +950,7 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(1), Yside(1), Xside(2), Yside(2))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -960,6 +970,7 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(1), Yside(1), Xside(2), Yside(2))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -977,6 +988,7 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(1), Yside(1), Xside(1), Yside(1))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -1003,8 +1015,9 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(1), Yside(1), Xside(3), Yside(3))
+            pen1.Dispose()
         End If
-        If k2 = Ksnum(1) Then
+        If Ksnumb(k2) = Ksnum(1) Then
             k0 = 1
         Else
             k0 = 2
@@ -1209,6 +1222,7 @@ Public Class JWingPos3
             KD = Str(zb)
             Call JWingCom.DrawNodeVar(gr, KD, xb, yb)
         End If
+        pen1.Dispose()
 
     End Sub
 
@@ -1221,6 +1235,7 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xside(1), Yside(1), Xside(2), Yside(2))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -1234,6 +1249,7 @@ Public Class JWingPos3
         Else
             Dim pen1 As New Pen(colorx)
             gr.DrawLine(pen1, Xbuf(kc), Ybuf(kc), Xbuf(kc), Ybuf(kc))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -1249,6 +1265,7 @@ Public Class JWingPos3
             gr.DrawLine(pen1, Xbuf(1), Ybuf(1), Xbuf(2), Ybuf(2))
             gr.DrawLine(pen1, Xbuf(2), Ybuf(2), Xbuf(3), Ybuf(3))
             gr.DrawLine(pen1, Xbuf(3), Ybuf(3), Xbuf(1), Ybuf(1))
+            pen1.Dispose()
         End If
 
     End Sub
@@ -1328,7 +1345,7 @@ Public Class JWingPos3
         End If
         DrawAreaSet()
         ' The picture size changed, so a new bitmap is needed.
-        PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height) : InitDrawExe()
+        PicImage.Dispose() : PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height) : InitDrawExe()
     End Sub
 
     Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.Click
@@ -1342,8 +1359,11 @@ Public Class JWingPos3
             Case Windows.Forms.MouseButtons.Left
                 If e.X > 0 And e.Y > 0 Then
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
-                        Xmb = e.X : Ymb = e.Y
+                        Xmb = e.X : Ymb = e.Y : Xms = Xmb : Yms = Ymb
                         JWingCom.Xmouse(1) = Xmb : JWingCom.Ymouse(1) = Ymb
+                        ' Both corners start at the press point, so a click without a drag selects
+                        ' nothing.
+                        JWingCom.Xmouse(2) = Xmb : JWingCom.Ymouse(2) = Ymb
                         KmouseDrag = 1
                     End If
                 End If
@@ -1351,6 +1371,8 @@ Public Class JWingPos3
                 If e.X > 0 And e.Y > 0 Then
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                         Xm0 = e.X : Ym0 = e.Y
+                        ' A release without a move then adds nothing to the pan.
+                        Xm1 = Xm0 : Ym1 = Ym0
                     End If
                 End If
             Case Windows.Forms.MouseButtons.Right
@@ -1385,7 +1407,9 @@ Public Class JWingPos3
                             DrawFocusRect2() : KmouseDrag = 1
                         End If
                         Xmb = e.X : Ymb = e.Y : JWingCom.Xmouse(2) = Xmb : JWingCom.Ymouse(2) = Ymb
-                        ' The corners are kept ordered so that entry 1 is the top-left.
+                        ' The corners are ordered afresh from the press point so that entry 1 is
+                        ' the top-left.
+                        JWingCom.Xmouse(1) = Xms : JWingCom.Ymouse(1) = Yms
                         If JWingCom.Xmouse(1) > JWingCom.Xmouse(2) Then
                             kk = JWingCom.Xmouse(1) : JWingCom.Xmouse(1) = JWingCom.Xmouse(2) : JWingCom.Xmouse(2) = kk
                         End If
@@ -1474,7 +1498,7 @@ Public Class JWingPos3
                 Icheckb = -1
                 ' InitFlag = 0 makes the value range and header follow the zoomed elements.
                 KmouseDrag = 0 : InitFlag = 0
-                PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+                PicImage.Dispose() : PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                 InitDrawExe()
             End If
             gr2.Dispose() : KmouseDrag = 0
@@ -1525,6 +1549,7 @@ Public Class JWingPos3
         ' Prints the unscaled image stretched to 720×450 whatever the picture size; screen zoom
         ' and pan are not included.
         gf.DrawImage(PictureBox1.Image, 20, ypos, 720, 450)
+        Labelfont.Dispose() : xylabelfont.Dispose() : brush1.Dispose()
     End Sub
 
     Private Sub RadioButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.Click

@@ -24,6 +24,10 @@ Public Class JWingPos6
     Dim LineWidth As Integer
     Dim Carrow, Cvector, DrawRatio, StdLenb As Single
     Dim Xm0, Ym0, Xm1, Ym1, Xmb, Ymb, Xmove, Ymove As Single
+    ''' <summary>
+    ''' The left-button press point, which stays one corner of the frame while dragging.
+    ''' </summary>
+    Dim Xms, Yms As Single
     Dim XYfocus As Rectangle
     Dim Angle(), AngleW(), Vector(), VectorW() As Single
 
@@ -285,6 +289,7 @@ Public Class JWingPos6
         label0 = label0 + labv + Str(TfpB(2))
 
         DrawNodeVar(gr, label0, xb, yb)
+        pen1.Dispose()
 
     End Sub
 
@@ -584,6 +589,7 @@ Public Class JWingPos6
         DrawAreaSet()
         ' The bitmap must match the new PictureBox size. DrawAreaSet runs first so the margins
         ' follow that size.
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
         InitDrawExe()
@@ -601,8 +607,14 @@ Public Class JWingPos6
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                         Xmb = e.X
                         Ymb = e.Y
+                        Xms = Xmb
+                        Yms = Ymb
                         Xmouse(1) = Xmb
                         Ymouse(1) = Ymb
+                        ' Both corners start at the press point, so a click without a drag selects
+                        ' nothing.
+                        Xmouse(2) = Xmb
+                        Ymouse(2) = Ymb
                         KmouseDrag = 1
                     End If
                 End If
@@ -612,6 +624,9 @@ Public Class JWingPos6
                     If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                         Xm0 = e.X
                         Ym0 = e.Y
+                        ' A release without a move then adds nothing to the pan.
+                        Xm1 = Xm0
+                        Ym1 = Ym0
                     End If
                 End If
 
@@ -666,6 +681,9 @@ Public Class JWingPos6
                         Ymb = e.Y
                         Xmouse(2) = Xmb
                         Ymouse(2) = Ymb
+                        ' The corners are sorted from the press point each time, so it is never lost.
+                        Xmouse(1) = Xms
+                        Ymouse(1) = Yms
 
                         If Xmouse(1) > Xmouse(2) Then
                             k0 = Xmouse(1)
@@ -790,6 +808,7 @@ Public Class JWingPos6
 
                 ' A fresh bitmap with InitFlag = 0 rescales the axes to the selected elements.
                 InitFlag = 0
+                PicImage.Dispose()
                 PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                 InitDrawExe()
 
@@ -858,6 +877,7 @@ Public Class JWingPos6
 
         ' Prints the bitmap at a fixed 600 by 450, below the title at y 20 and the label at y 40.
         gr.DrawImage(PictureBox1.Image, 20, i, 600, 450)
+        Font1.Dispose() : Font2.Dispose() : Brush1.Dispose()
 
     End Sub
 
@@ -905,9 +925,9 @@ Public Class JWingPos6
     End Sub
 
     Private Sub JWingPos6_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
-        ' Ignores resizes before the first draw. InitFlag is cleared for this draw so the axes are
-        ' rescaled to the new size.
-        If InitFlag > 0 Then
+        ' Ignores resizes before the first draw and moves that keep the size. InitFlag is cleared
+        ' for this draw so the axes are rescaled to the new size.
+        If InitFlag > 0 And PictureBox1.Size <> New Size(ClientSize.Width - 176, ClientSize.Height - 112) Then
 
             ' Keeps the form at least the size of the standard window.
             If Me.Width < 792 Then Me.Width = 792
@@ -917,6 +937,7 @@ Public Class JWingPos6
 
             Dim gr As Graphics
             InitFlag = 0
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
 

@@ -53,6 +53,7 @@ Public Class JWingSDraw
 
         ' The bitmap keeps the old picture size, so it is rebuilt after the resize. DrawAreaSet
         ' must run first because the scale depends on the plot margins.
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         InitDrawExe()
     End Sub
@@ -155,6 +156,8 @@ Public Class JWingSDraw
                 gr.DrawLine(Pens.Green, Xc, Yc, Xd, Yd)
             Next i
         End If
+        pfont.Dispose()
+        xBrush.Dispose()
 
     End Sub
 
@@ -198,6 +201,9 @@ Public Class JWingSDraw
                 '始点、移動開始座標を記録
                 Xm0 = e.X
                 Ym0 = e.Y
+                ' A release without a move then adds nothing to the pan.
+                Xm1 = Xm0
+                Ym1 = Ym0
             End If
         End If
 
@@ -295,6 +301,8 @@ Public Class JWingSDraw
         ' Prints the unzoomed, unpanned bitmap. In the full-screen layout it is scaled down into
         ' 610x450.
         gr.DrawImage(PictureBox1.Image, 20, 60, 610, 450)
+        pfont.Dispose()
+        xBrush.Dispose()
     End Sub
 
     Private Sub JWingSDraw_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -327,8 +335,8 @@ Public Class JWingSDraw
     Private Sub JWingSDraw_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
         Dim gr As Graphics
         ' InitFlag is 0 until the first drawing in Load and is cleared while this handler works,
-        ' so the resize code does not run then.
-        If InitFlag > 0 Then
+        ' so the resize code does not run then, nor when the window was only moved.
+        If InitFlag > 0 And PictureBox1.Size <> New Size(ClientSize.Width - 186, ClientSize.Height - 104) Then
             ' Never lets the window shrink below the standard 802x595 size.
             If Me.Width < 802 Then
                 Me.Width = 802
@@ -338,6 +346,7 @@ Public Class JWingSDraw
             End If
             PictureBox1.Size = New Size(ClientSize.Width - 186, ClientSize.Height - 104)
             InitFlag = 0
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
             gr = Graphics.FromImage(PictureBox1.Image)

@@ -13,6 +13,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub SpecFileThatCannotBeOpenedReadOrSavedIsReportedOnceAndNotRecorded()
+        Title = "仕様" : RC = 1 : XC2 = -0.1 : YC2 = 0.1 : NCalS = 5 : NX = 20
+        Run(AddressOf Menu.MenuFile3.PerformClick)
+        KdataBackup = 0
+        Using held As New FileStream(Fspec, FileMode.Open, FileAccess.Read, FileShare.None)
+            Run(AddressOf Menu.MenuFile1.PerformClick)
+        End Using
+        Assert.Equal({"オープンエラー: 指定されたデータファイルが開けません！"}, Seen)
+        File.WriteAllLines(Dir & "/short.aus", {"""短い""", """基本円の半径a"",2"})
+        Fspec = Dir & "/short.aus"
+        Run(AddressOf Menu.MenuFile1.PerformClick)
+        Assert.Equal({"ファイルエラー: 元データファイルを読み込めません！"}, Seen)
+        ' The temp file still names the last file read or saved.
+        Dim last = Function() File.ReadAllLines(Dir & "/JoukoWing.tmp")(0).Trim(""""c)
+        Assert.Equal(Dir & "/wing.aus", last())
+        Fspec = "/proc/wing.aus"
+        KdataChange1 = 1
+        Run(AddressOf Menu.MenuFile3.PerformClick)
+        Assert.Contains("ファイルエラー: データをファイルへ保存できません！", Seen)
+        Assert.Equal(1, KdataChange1)
+        Assert.Equal(Dir & "/wing.aus", last())
+    End Sub
+
+    <Fact>
     Public Sub MeshOfTheExample()
         Mesh(Menu)
         Assert.Equal(880, Npoint)
@@ -34,6 +58,21 @@ Public Class JobTests
         Dim drag As Double = ResultValue(lines, "翼の抗力", phys)
         Assert.InRange(lift, 0.99 * Rou * Velocity * Ganma, 1.01 * Rou * Velocity * Ganma)
         Assert.InRange(drag, -0.02 * lift, 0.02 * lift)
+        ' The circle in the computation space meets the same stream at the same angle.
+        lift = ResultValue(lines, "翼の揚力", 0)
+        drag = ResultValue(lines, "翼の抗力", 0)
+        Assert.InRange(lift, 0.99 * Rou * Velocity * Ganma, 1.01 * Rou * Velocity * Ganma)
+        Assert.InRange(drag, -0.02 * lift, 0.02 * lift)
+    End Sub
+
+    <Fact>
+    Public Sub CalculationBeforeAnyDataFileIsSavedSaysItCannotWriteTheResult()
+        Mesh(Menu)
+        Fy = ""
+        Velocity = 10 : Alpha = 5 : Rou = 1.2 : PressStd = 0
+        Run(AddressOf Menu.MenuItem17.PerformClick)
+        Assert.Equal({"ファイルエラー: 計算結果をファイルへ出力できません！"}, Seen)
+        Assert.Empty(Opened(Of JWingCal3)())
     End Sub
 
     <Fact>

@@ -16,17 +16,8 @@ Public Class MenuTests
     ''' <summary>Each drawing window's コピー印刷 leaves a page in the printer's PDF folder.</summary>
     <Fact>
     Public Sub CopyPrintOfEachDrawingWindowPrintsAPage()
-        Calculate(Menu)
         Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim windows As New List(Of Form)
-        Menu.MenuFile4.PerformClick()
-        Menu.MenuDFile4.PerformClick()
-        Menu.MenuItem10.PerformClick()
-        Opened(Of JWingPost)()(0).Button1.PerformClick()
-        Menu.MenuItem11.PerformClick()
-        Opened(Of JWingPost)()(0).Button1.PerformClick()
-        windows.AddRange({Opened(Of JWingSDraw)()(0), Opened(Of Elem2DDraw)()(0), Opened(Of JWingPos6)()(0), Opened(Of JWingPos3)()(0)})
-        For Each w As Form In windows
+        For Each w As Form In DrawingWindows(Menu)
             Directory.CreateDirectory(pdf)
             Dim before As Integer = Directory.GetFiles(pdf, "*.pdf").Length
             CType(w.Controls("Button1"), Button).PerformClick()

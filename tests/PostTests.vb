@@ -67,6 +67,9 @@ Public Class PostTests
         Assert.Equal(xs.Max() - xs.Min(), Val(Split(lines(84), ",")(1)), 0.0001)
         Assert.Same(x0, X)
         Assert.Equal(880, Npoint)
+        ' A place that cannot take the file gets a message instead of an error.
+        Run(Sub() DfileOut2("/proc/wing_wing.dat"))
+        Assert.Equal({"ファイルエラー: データをファイルへ保存できません！"}, Seen)
     End Sub
 
     <Fact>

@@ -14,11 +14,14 @@ Friend Module Ui
     Friend Other As Action(Of Form)
     Private Done As Form
 
-    ''' <summary>Shows the main window, then points DirOpen and the file names at a new folder.</summary>
+    ''' <summary>
+    ''' Shows the main window, then points DirOpen and the file names at a new folder, whose name
+    ''' holds a period as many users' folders do.
+    ''' </summary>
     Friend Function Start() As JWingMenu
         Dim menu As New JWingMenu
         menu.Show()
-        Dir = Path.Combine(Path.GetTempPath(), "jw" & Guid.NewGuid().ToString("N"))
+        Dir = Path.Combine(Path.GetTempPath(), "jw." & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Dir)
         DirOpen = Dir
         Fspec = Dir & "/wing.aus" : Fm = Dir & "/wing.dat" : Fy = Dir & "/wing.res"
@@ -103,6 +106,28 @@ Friend Module Ui
         Next
         Return r
     End Function
+
+    ''' <summary>The four drawing windows of the calculated example: spec, mesh, vectors, contours.</summary>
+    Friend Function DrawingWindows(ByVal menu As JWingMenu) As List(Of Form)
+        Calculate(menu)
+        menu.MenuFile4.PerformClick()
+        menu.MenuDFile4.PerformClick()
+        menu.MenuItem10.PerformClick()
+        Opened(Of JWingPost)()(0).Button1.PerformClick()
+        menu.MenuItem11.PerformClick()
+        Opened(Of JWingPost)()(0).Button1.PerformClick()
+        Return New List(Of Form) From {Opened(Of JWingSDraw)()(0), Opened(Of Elem2DDraw)()(0), Opened(Of JWingPos6)()(0), Opened(Of JWingPos3)()(0)}
+    End Function
+
+    ''' <summary>Presses the button at the first point, moves through the others and releases at the last.</summary>
+    Friend Sub Drag(ByVal c As Control, ByVal button As MouseButtons, ParamArray xy As Integer())
+        Dim raise = Sub(name As String, i As Integer) GetType(Control).GetMethod("OnMouse" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(button, 1, xy(i), xy(i + 1), 0)})
+        raise("Down", 0)
+        For i = 2 To xy.Length - 2 Step 2
+            raise("Move", i)
+        Next
+        raise("Up", xy.Length - 2)
+    End Sub
 
     ''' <summary>The forms of type T that are open now (Mono keeps a form that closed in its Load in OpenForms).</summary>
     Friend Function Opened(Of T As Form)() As List(Of T)
