@@ -72,8 +72,6 @@ Public Class Elem2DDraw
 	End Sub
 
 	Private Sub DrawExecute(ByRef gr As System.Drawing.Graphics)
-		Dim xe(8) As Single
-		Dim ye(8) As Single
 		' Val gives 0 for text that isn't a number, so that and anything below 1 fall back to 8
 		' points.
 		JWingCom.KnumSize = Val(TextBox1.Text)
@@ -92,7 +90,6 @@ Public Class Elem2DDraw
 		Dim font3 As New System.Drawing.Font("ＭＳ ゴシック", 10)
 		'文字列を描画するための黒ブラシ
 		Dim myBrush As New SolidBrush(Color.Black)
-		Dim myBrush2 As New SolidBrush(Color.Violet)
 		Dim DPIx, DPIy As Single
 		DPIx = gr.DpiX
 		DPIy = gr.DpiY
@@ -181,7 +178,7 @@ Public Class Elem2DDraw
 		yy2 = JWingCom.YC2 - JWingCom.RC2
 		XYCalc2(xx2, yy2)
 		gr.DrawEllipse(Pens.Red, xx1, yy1, xx2 - xx1, yy2 - yy1)
-		font1.Dispose() : font2.Dispose() : font3.Dispose() : myBrush.Dispose() : myBrush2.Dispose()
+		font1.Dispose() : font2.Dispose() : font3.Dispose() : myBrush.Dispose()
 		System.Windows.Forms.Application.DoEvents()
 	End Sub
 
@@ -274,7 +271,7 @@ Public Class Elem2DDraw
 	''' with the current zoom and pan.
 	''' </summary>
 	Private Sub ReDrawExe()
-		Dim xg, yg, wg, hg As Integer
+		Dim wg, hg As Integer
 		Dim gr As System.Drawing.Graphics
 		gr = Graphics.FromImage(PictureBox1.Image)
 		gr.Clear(Color.White)
@@ -395,7 +392,7 @@ Public Class Elem2DDraw
 			If (Math.Abs(e.X - Xm0) > k Or Math.Abs(e.Y - Ym0) > k) And _
 			  (Math.Abs(e.X - Xm1) > k Or Math.Abs(e.Y - Ym1) > k) Then
 				If (e.X > 0 And e.Y > 0) And (e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
-					Dim xg, yg, wg, hg As Integer
+					Dim wg, hg As Integer
 					Dim xg1, yg1 As Single
 					Dim gr As System.Drawing.Graphics
 					Xm1 = e.X : Ym1 = e.Y
@@ -414,7 +411,7 @@ Public Class Elem2DDraw
 
 	Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
 		Dim gr As System.Drawing.Graphics
-		Dim i, n1, n2, k1, k2 As Integer
+		Dim i, n1, n2, k1 As Integer
 		Dim xh1, yh1, xh2, yh2 As Single
 		If e.Button = Windows.Forms.MouseButtons.Left Then
 			gr = PictureBox1.CreateGraphics
@@ -466,7 +463,7 @@ Public Class Elem2DDraw
 
 	Private Sub PictureBox1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseWheel
 		If e.Delta = 0 Then Exit Sub
-		Dim xg, yg, wg, hg As Integer
+		Dim wg, hg As Integer
 		Dim gr As System.Drawing.Graphics
 		Dim xw0, yw0 As Integer
 		Dim ratio As Single
@@ -493,7 +490,6 @@ Public Class Elem2DDraw
 	Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 		Dim gr As Graphics = e.Graphics
 		Dim font1 As New Font("ＭＳ ゴシック", 12)
-		Dim font2 As New Font("ＭＳ ゴシック", 10)
 
 		'文字列を描画するための黒ブラシ
 		Dim myBrush As New SolidBrush(Color.Black)
@@ -501,7 +497,7 @@ Public Class Elem2DDraw
 		gr.DrawString(Title, font1, myBrush, 20, 20)
 		' The bitmap is always squeezed into 600x450, even when the full-screen one is larger.
 		gr.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
-		font1.Dispose() : font2.Dispose() : myBrush.Dispose()
+		font1.Dispose() : myBrush.Dispose()
 	End Sub
 
 	Private Sub Elem2DDraw_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown

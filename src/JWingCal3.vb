@@ -1,5 +1,4 @@
 Public Class JWingCal3
-    Dim KPressStd As Integer
     Dim ForceLiftI As Single
     Dim ForceX As Single, ForceY As Single
     Dim ForceXI As Single, ForceYI As Single

@@ -9,7 +9,7 @@ Module JWingCom
     Public UFileB(6) As String
 
     Public DirOpen, CalcRes, Fspec As String
-    Public Fm, Fmj, Fy, Title As String
+    Public Fm, Fy, Title As String
     Public Timst As Date
     Public Const Pai As Single = 3.141593
     Public ArrText As New ArrayList()
@@ -405,7 +405,6 @@ Module JWingCom
     Public Sub CompDiv(ByRef buf() As Single, ByRef rbuf() As Single)
 
         Dim bunbo As Single
-        Dim B1, B2 As Single
 
         bunbo = buf(1) ^ 2 + buf(2) ^ 2
 
@@ -419,9 +418,6 @@ Module JWingCom
             MsgBox(ss, MsgBoxStyle.OkOnly, "計算エラー")
             End
         End If
-
-        B1 = Math.Abs(buf(1) * buf(3) + buf(2) * buf(4))
-        B2 = Math.Abs(buf(1) * buf(4) - buf(2) * buf(3))
 
     End Sub
 
@@ -1555,27 +1551,18 @@ LL1:
     ''' </summary>
     Public Sub OutlineDraw(ByRef gr As Graphics, ByVal k1 As Integer, ByVal k2 As Integer, ByRef xdb() As Single, ByRef ydb() As Single)
 
-        Dim fn As New System.Drawing.Font("ＭＳ ゴシック", 10)
-        Dim fn2 As New System.Drawing.Font("ＭＳ ゴシック", 12, System.Drawing.FontStyle.Bold)
-        Dim br As New System.Drawing.SolidBrush(Color.Black)
-
-        Dim xa, ya, xb, yb, xmax, ymax As Single
-        Dim ip, ipp2, ich As Integer
-        Dim iss As Integer
+        Dim xa, ya, xb, yb As Single
+        Dim ip, ipp2 As Integer
 
         OutSideCheck()
 
-        ich = 0
-        iss = 0
         For ie = k1 To k2
             If KdrawElem(ie) > 0 Then
-                xmax = 0.0 : ymax = 0.0
                 For ipp = 1 To 4
                     If KEInside(ie, ipp) = 0 Then
                         ip = NNelem(ie, ipp)
                         xa = xdb(ip) : ya = ydb(ip)
                         XYCalc2(xa, ya)
-                        xmax = xmax + xa : ymax = ymax + ya
 
                         ipp2 = ipp + 1
                         If ipp2 > 4 Then
@@ -1589,7 +1576,6 @@ LL1:
                 Next ipp
             End If
         Next ie
-        fn.Dispose() : fn2.Dispose() : br.Dispose()
 
     End Sub
 
@@ -1834,7 +1820,6 @@ LL1:
     ''' </summary>
     Public Sub SideMesh(ByVal n1 As Integer, ByVal nb As Integer, ByVal xmin As Single, ByVal xmax As Single, ByVal ymin As Single, ByVal ymax As Single, ByRef xbuf() As Single, ByRef ybuf() As Single)
 
-        Dim xxleft(5), yyleft(5) As Single
         Dim i, j, js As Integer
         Dim ms, iss, isp, k1, k2 As Integer
         Dim xa, ya, dx, dy, yy, xm, xa2, ya1, ya2 As Single
@@ -1955,7 +1940,6 @@ LL1:
     ''' </summary>
     Public Sub SideMesh2(ByVal meshR As Integer, ByVal xs As Single, ByRef xbuf() As Single, ByRef ybuf() As Single)
 
-        Dim xxleft(5), yyleft(5) As Single
         Dim i, knum As Integer
         Dim ic1, ic2, k1 As Integer
         Dim dx, dy, xa1, xa2, ya1, ya2 As Single

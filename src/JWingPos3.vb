@@ -291,10 +291,9 @@ Public Class JWingPos3
     ''' </summary>
     Private Sub DrawExecute(ByRef gr As Graphics)
 
-        Dim nn As Integer
-        Dim str1, str2, dlab As String
+        Dim str2, dlab As String
         Dim DPIx, DPIy As Single
-        Dim xL, xU, yL, yU As Single
+        Dim xL, xU As Single
         Dim ck3 As CheckState
         dlab = ""
         DPIx = gr.DpiX : DPIy = gr.DpiY
@@ -391,8 +390,8 @@ Public Class JWingPos3
     Private Sub ElemDraw(ByRef gr As Graphics, ByVal kstart As Integer, ByVal kend As Integer, _
                          ByVal ndiv As Integer, ByVal zmx As Single, ByVal zmn As Single)
 
-        Dim k, k1, k2, kn, k0, k1b, k2b, k2bb, kcc, kst, ketn, kc, kc0, kc1, kcc0, kpass, ks1, ks2 As Integer
-        Dim x0, x1, x2, Divratio, absZ, ad1, ad2, z0, z1, Fp0 As Single
+        Dim k, k1, k2, kn, k0, k1b, k2b, k2bb, kcc, kst, kc, kc0, kc1, kcc0, kpass, ks1, ks2 As Integer
+        Dim Divratio, absZ, ad1, z0, z1 As Single
         Dim colorx As Color
 
         If zmn < Zstd(0) Then
@@ -645,7 +644,7 @@ Public Class JWingPos3
     Private Sub ElemSideDraw(ByRef gr As Graphics, ByVal k1 As Integer, ByVal k2 As Integer, _
                              ByRef xdb() As Single, ByRef ydb() As Single)
 
-        Dim k, ks, ks1, ks2 As Integer
+        Dim k, ks, ks2 As Integer
         Dim x0, x1, y0, y1 As Single
 
         For k = k1 To k2
@@ -684,10 +683,9 @@ Public Class JWingPos3
                         ByVal ndiv As Integer, ByVal z1 As Single, ByVal z2 As Single, _
                         ByRef xdb() As Single, ByRef ydb() As Single)
 
-        Dim k, kk, kn, kn0, kn1, kn2, kstart, kend, ksc, kc As Integer
-        Dim z0, dz, ztemp, xbar, ybar, zbar, yi, ydum, dypix, x0, ypixstart, Cmuragen, zmx, zmn As Single
-        Dim lhex, Xmin, ypix, Xmaxx, ypixbf, Xinterval, ypixb As Single
-        Dim xpix1, xpix2, xpix3, xpix4, ypix1, ypix2, ypix3, ypix4, dd As Single
+        Dim kk, kn, kstart, kend, ksc, kc As Integer
+        Dim z0, dz, ztemp, xbar, ybar, zbar, ydum, dypix, x0, ypixstart, Cmuragen, zmx, zmn As Single
+        Dim lhex, Xmin, ypix, Xmaxx, Xinterval, ypixb As Single
         Dim LabelStr As String
         Dim colorx As Color
         Dim axfont As New Font("ＭＳ ゴシック", 9)
@@ -1085,7 +1083,7 @@ Public Class JWingPos3
     ''' </summary>
     Private Sub SideChange(ByVal k1 As Integer, ByVal k2 As Integer)
 
-        Dim k, kc1 As Integer
+        Dim kc1 As Integer
         Dim xc1, yc1 As Single
 
         kc1 = Ksnum(k1) : xc1 = Xside(k1) : yc1 = Yside(k1)
@@ -1122,8 +1120,8 @@ Public Class JWingPos3
     ''' </summary>
     Private Sub SpecPointDisp(ByRef gr As Graphics, ByRef xdb() As Single, ByRef ydb() As Single)
 
-        Dim KD, KAstring, KBstring As String
-        Dim ke0, KlenA, KlenB, kn, no, kh, krel, kker1, kker2, k0 As Integer
+        Dim KD As String
+        Dim ke0, no, kh, krel, kker2, k0 As Integer
         Dim x0, y0 As Single
         Dim xb, yb, xbar, ybar, dx, dy, z1, z2, Kr, zbar, zb As Single
 
@@ -1453,7 +1451,7 @@ Public Class JWingPos3
 
         Dim msgbtn As MsgBoxStyle
         Dim msgresult As MsgBoxResult
-        Dim kpb(), kb, kk, kpa, kp1, kp2 As Integer
+        Dim kpb(), kk, kpa, kp1, kp2 As Integer
         Dim Xr1, Yr1, Xr2, Yr2 As Single
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -1516,7 +1514,6 @@ Public Class JWingPos3
     ''' </summary>
     Private Sub PictureBox1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseWheel
         If e.Delta <> 0 Then
-            Dim Xs, Ys As Single
             Dim Xp As Integer = (e.X - Xmove)
             Dim Yp As Integer = (e.Y - Ymove)
             Dim pheight, pwidth As Integer

@@ -29,12 +29,12 @@ Public Class JWingPos6
     ''' </summary>
     Dim Xms, Yms As Single
     Dim XYfocus As Rectangle
-    Dim Angle(), AngleW(), Vector(), VectorW() As Single
+    Dim Angle(), Vector() As Single
 
     Private Sub CfileInput2(ByVal fxx As String)
 
         Dim lbuf As String = ""
-        Dim Nbp, k1, k2 As Integer
+        Dim Nbp, k1 As Integer
 
         k1 = FreeFile()
         FileOpen(k1, fxx, OpenMode.Input)
@@ -119,8 +119,7 @@ Public Class JWingPos6
         ' Reads the text boxes first, so every draw uses the values currently typed.
         TextInputAll()
 
-        Dim dx, dy As Single
-        Dim xdpm, ydpm, c1, a1, a2, xdb, ydb, vecmax1, vxmaxb, vxminb, vymaxb, vyminb As Single
+        Dim xdpm, ydpm, c1, a1, vecmax1, vxmaxb, vxminb, vymaxb, vyminb As Single
         Dim dw, dh As Single
 
         xdpm = gr.DpiX
@@ -238,10 +237,9 @@ Public Class JWingPos6
 
         'マウス近傍の節点を表示
         Dim label0, labu, labv As String
-        Dim LabMouse As String
-        Dim k, num1, num2, num1u, num1v As Integer
-        Dim xb, yb, R, vel1, vel2, dy As Single
-        Dim TfpB(2), TfpU, TfpV As Single
+        Dim k, num1, num1u, num1v As Integer
+        Dim xb, yb, R, vel2, dy As Single
+        Dim TfpB(2) As Single
         Dim pen1 As New Pen(Drawing.Color.Purple)
         pen1.Width = 3.0
 
@@ -663,7 +661,7 @@ Public Class JWingPos6
 
     Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
 
-        Dim k0, k1 As Integer
+        Dim k0 As Integer
 
         If e.Button = MouseButtons.Left Then
             If e.X <> Xmb Or e.Y <> Ymb Then         '移動したら
@@ -750,9 +748,8 @@ Public Class JWingPos6
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
 
         If e.Button = MouseButtons.Left Then
-            Dim X1, Y1, VecMax1 As Single
             Dim gr As Graphics
-            Dim k, k01, k12 As Integer
+            Dim k, k01 As Integer
             Dim k0, k02, k03, k13 As Single
             Dim NmagBuf() As Integer
             gr = PictureBox1.CreateGraphics

@@ -11,8 +11,6 @@ Public Class JWingSDraw
     Dim Ym0 As Single
     Dim Xm1 As Single
     Dim Ym1 As Single
-    Dim Xmb As Single
-    Dim Ymb As Single
     Dim Xmove As Single
     Dim Ymove As Single
 
