@@ -44,13 +44,13 @@ Public Class JWingCal3
         Dim Rdel As Single
         Dim ALP, VVX As Single
 
-        ALP = 3.141593F * Alpha / 180
+        ALP = Pai * Alpha / 180
         STh = Math.Sin(ALP)
         CTh = Math.Cos(ALP)
         VX = Velocity * CTh
         UY = Velocity * STh
         Xlen = 2 * NCalS * RC
-        YX3 = Ganma / (2 * 3.141593F)
+        YX3 = Ganma / (2 * Pai)
         RF2 = RC2 * RC2
         ' Distance floor of 1/1000 of a cell width; e.g. Xlen = 20 and NX = 40 give 0.0005. RR1
         ' and DK4 are clamped to its square, so a node at the origin or the circle centre does not
@@ -98,9 +98,9 @@ Public Class JWingCal3
             '
             If RX4 = 0 Then
                 If RY4 > 0 Then
-                    VVX = 3.141593F / 2
+                    VVX = Pai / 2
                 Else
-                    VVX = 3.141593F * 3 / 2
+                    VVX = Pai * 3 / 2
                 End If
             Else
                 ' VVX is the polar angle of the offset in [0, 2π). E.g. (−1, −1) gives π/4 + π =
@@ -109,10 +109,10 @@ Public Class JWingCal3
                 VVX = Math.Atan(RY4 / RX4)
                 If RX4 > 0 Then
                     If RY4 < 0 Then
-                        VVX = 2 * 3.141593F + VVX
+                        VVX = 2 * Pai + VVX
                     End If
                 Else
-                    VVX = 3.141593F + VVX
+                    VVX = Pai + VVX
                 End If
             End If
             RFq = RF2 / DK4
@@ -193,11 +193,11 @@ Public Class JWingCal3
         Call CircleSet()
         Dim AL As Single, ALX As Single
         ' ThetaS is in radians and is turned to degrees so it can be added to Alpha.
-        AL = -ThetaS * 180 / 3.141593F
-        ALX = (Alpha + AL) * 3.141593F / 180
+        AL = -ThetaS * 180 / Pai
+        ALX = (Alpha + AL) * Pai / 180
 
         ' Gives Γ = 4π·V·RC2·sin(α − ThetaS). This must run before CalcExeF, which reads Ganma.
-        Ganma = 4 * 3.141593F * Velocity * RC2 * Math.Sin(ALX)
+        Ganma = 4 * Pai * Velocity * RC2 * Math.Sin(ALX)
     End Sub
     ''' <summary>
     ''' Applies TransMat as a 2-D homogeneous transform: the rotation block plus column 3 as
@@ -544,7 +544,7 @@ Public Class JWingCal3
         Dim b, s, t, st As Single
         ReDim TransMat(3, 3)
         ReDim pxx(3, 3), ppxx(3, 3)
-        s = 3.141593F / 180
+        s = Pai / 180
         t = zr * s
         '
         ' 平行移動の逆行列
@@ -654,7 +654,7 @@ Public Class JWingCal3
         Call ForceCalc(ForceXI, ForceYI, NNelem, Press, X, Y)
         ' The circle-plane stream comes in at Alpha, so that force is turned back by Alpha, as
         ' RotateBack turns the wing, into drag along the stream and lift across it.
-        Dim ca As Single = Math.Cos(3.141593F * Alpha / 180), sa As Single = Math.Sin(3.141593F * Alpha / 180)
+        Dim ca As Single = Math.Cos(Pai * Alpha / 180), sa As Single = Math.Sin(Pai * Alpha / 180)
         Dim fxi As Single = ForceXI
         ForceXI = fxi * ca + ForceYI * sa
         ForceYI = ForceYI * ca - fxi * sa

@@ -460,8 +460,8 @@ Module JWingCom
     End Sub
 
     ''' <summary>
-    ''' ix stays 0 when nothing changed; otherwise it holds the MsgBox result, where 6 is Yes, which
-    ''' also clears KdataChange.
+    ''' ix stays 0 when nothing changed; otherwise it holds the MsgBox result, and Yes also clears
+    ''' KdataChange.
     ''' </summary>
     Public Sub DataStoreCheck(ByRef ix As Integer)
 
@@ -469,7 +469,7 @@ Module JWingCom
         If KdataChange > 0 Then
             Dim ss As String = Fm + "ファイルが変更されていますが、保存なしでよいですか？"
             ix = MsgBox(ss, MsgBoxStyle.YesNo, "データ変更の警告")
-            If ix = 6 Then
+            If ix = MsgBoxResult.Yes Then
                 KdataChange = 0
             End If
         End If

@@ -249,9 +249,9 @@ Public Class JWingMenu
 
     Private Sub MenuDFile1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDFile1.Click
         Dim Kreq As Integer
-        ' DataStoreCheck returning 7 in Kreq cancels the action. Every other value proceeds.
+        ' DataStoreCheck returning No in Kreq cancels the action. Every other value proceeds.
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         InOut = 0
@@ -309,7 +309,7 @@ Public Class JWingMenu
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         ' KindPost selects the view JWingPost shows: 0 velocity vectors, 1 contours, 2 main result
@@ -321,9 +321,9 @@ Public Class JWingMenu
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         Dim Kreq As Integer
         ' End terminates the process at once. It is reached only after DataStoreCheck has not
-        ' returned 7.
+        ' returned No.
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         End
@@ -332,7 +332,7 @@ Public Class JWingMenu
     Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         KindPost = 0
@@ -343,7 +343,7 @@ Public Class JWingMenu
     Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         KindPost = 1
@@ -355,7 +355,7 @@ Public Class JWingMenu
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         KindPost = 2
@@ -366,7 +366,7 @@ Public Class JWingMenu
     Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         Dim PotFlowCalc As New JWingCal3
@@ -446,7 +446,7 @@ Public Class JWingMenu
 
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         KindPost = 3
@@ -458,7 +458,7 @@ Public Class JWingMenu
 
         Dim Kreq As Integer
         DataStoreCheck(Kreq)
-        If Kreq = 7 Then
+        If Kreq = MsgBoxResult.No Then
             Exit Sub
         End If
         KindPost = 4

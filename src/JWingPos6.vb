@@ -432,7 +432,7 @@ Public Class JWingPos6
                             If ux > 0 Then
                                 Angle(itg) = Atan(uy / ux)
                             Else
-                                Angle(itg) = 3.141593F + Atan(uy / ux)
+                                Angle(itg) = Pai + Atan(uy / ux)
                             End If
                         Else
                             If uy >= 0 Then
@@ -882,7 +882,7 @@ Public Class JWingPos6
 
         'キーｲﾍﾞﾝﾄ
 
-        If e.KeyChar = Chr(&H1B) And KmousePoint > 0 Then
+        If e.KeyChar = Chr(Keys.Escape) And KmousePoint > 0 Then
             '[Esc]キーが押されたか、を判別する
             KmousePoint = 0
             ' Esc clears the marked node. KeyPreview lets the form see keys before its controls.
