@@ -82,7 +82,7 @@ Public Class Elem2DDraw
 		JWingCom.KnumSb = JWingCom.KnumSize * 1.2 + 1 / 2
 		Dim s, s1 As String
 		Dim nn, ni, ne, ip As Integer
-		Dim xm, ym, xxp, yyp, length, r As Single
+		Dim xm, ym, xxp, yyp, dw, dh As Single
 		Dim xp, yp As Single
 		Dim font1 As New System.Drawing.Font("ＭＳ ゴシック", JWingCom.KnumSize)
 		Dim font2 As New System.Drawing.Font("ＭＳ ゴシック", _
@@ -93,14 +93,14 @@ Public Class Elem2DDraw
 		Dim DPIx, DPIy As Single
 		DPIx = gr.DpiX
 		DPIy = gr.DpiY
-		length = JWingCom.Xupper - JWingCom.Xlower
-		r = JWingCom.Yupper - JWingCom.Ylower
+		dw = JWingCom.Xupper - JWingCom.Xlower
+		dh = JWingCom.Yupper - JWingCom.Ylower
 		' The axis range is recomputed only while InitFlag is 0. Later redraws keep the same
 		' range, so zoom and pan stay consistent with the mapping.
 		If InitFlag = 0 Then
 			AxisCheck(JWingCom.KE1, JWingCom.KE2, XaxisMin, XaxisMax, YaxisMin, YaxisMax, JWingCom.X, JWingCom.Y)
 		End If
-		DrawScale(DPIx, DPIy, length, r, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
+		DrawScale(DPIx, DPIy, dw, dh, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
 
 		s = "X座標 " & Str(XaxisMin) & "～" & Str(XaxisMax)
 		s = s & "    Y座標 " & Str(YaxisMin) & "～" & Str(YaxisMax)

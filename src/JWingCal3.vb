@@ -139,25 +139,25 @@ Public Class JWingCal3
         '
         Dim k0, k1, k2, k3, k4 As Integer
         Dim aa, bb, lx, ly, rds, prs As Single
-        Dim rded(), rdsp(), ex() As Single
+        Dim ys(), xs(), ex() As Single
 
-        ReDim ex(2), rdsp(2), rded(2)
+        ReDim ex(2), xs(2), ys(2)
         k3 = NX / 2
-        Dim radd As Integer = Nelem - k3 + 1
+        Dim klast As Integer = Nelem - k3 + 1
         fx = 0
         fy = 0
 
-        For k0 = 1 To radd Step k3
+        For k0 = 1 To klast Step k3
             k1 = nnbuf(k0, 1)
             k2 = nnbuf(k0, 4)
-            rdsp(1) = xdb(k1)
-            rded(1) = ydb(k1)
+            xs(1) = xdb(k1)
+            ys(1) = ydb(k1)
             aa = prb(k1)
-            rdsp(2) = xdb(k2)
-            rded(2) = ydb(k2)
+            xs(2) = xdb(k2)
+            ys(2) = ydb(k2)
             bb = prb(k2)
-            lx = rdsp(2) - rdsp(1)
-            ly = rded(2) - rded(1)
+            lx = xs(2) - xs(1)
+            ly = ys(2) - ys(1)
             rds = Math.Sqrt(lx * lx + ly * ly)
             ' Trapezoid rule: mean end pressure times length. E.g. (0,0)→(1,0) with p = 2 at both
             ' ends gives prs = 2 and normal (0, −1), so fy grows by 2.
@@ -175,10 +175,8 @@ Public Class JWingCal3
         Next k0
     End Sub
     Private Function ForceStD() As Single
-        Dim ff As Single
         ' Kutta–Joukowski lift per unit span, ρ·V·Γ, reported beside the integrated lift.
-        ff = Rou * Velocity * Ganma
-        Return ff
+        Return Rou * Velocity * Ganma
     End Function
     Private Sub InitialSet()
         '
@@ -288,7 +286,7 @@ Public Class JWingCal3
         '
 
         Dim bfbuf1, bfbuf2 As String
-        Dim Diyy, Kbuf1(), jj As Integer
+        Dim ip, Kbuf1(), jj As Integer
         Dim zbuf, Kbuf2() As Single
         ReDim Kbuf1(10), Kbuf2(10)
         bfbuf1 = ""
@@ -306,11 +304,11 @@ Public Class JWingCal3
         WriteLine(Kfile, "循環Γ", Ganma)
         WriteLine(Kfile, bfbuf2)
         WriteLine(Kfile, "物理空間の節点データ（節点番号、Ｘ座標、Ｙ座標）")
-        For Diyy = 1 To Npoint
+        For ip = 1 To Npoint
             ' Str puts a leading space before non-negative numbers.
-            bfbuf1 = Str(Diyy) + ",   " + Str(XT(Diyy)) + ",   " + Str(YT(Diyy))
+            bfbuf1 = Str(ip) + ",   " + Str(XT(ip)) + ",   " + Str(YT(ip))
             PrintLine(Kfile, bfbuf1)
-        Next Diyy
+        Next ip
         WriteLine(Kfile, bfbuf2)
         WriteLine(Kfile, "＜計算空間の結果出力＞")
         bfbuf1 = "節点番号、速度ポテンシャル、流れ関数、X方向速度、Y方向速度、圧力"
@@ -318,10 +316,10 @@ Public Class JWingCal3
         '
         ' 出力
         '
-        For Diyy = 1 To Npoint
-            bfbuf1 = Str(Diyy) + ",   " + Str(Potent1(Diyy)) + ",   " + Str(Potent2(Diyy))
-            bfbuf1 = bfbuf1 + ",  " + Str(VelX(Diyy)) + ",  " + Str(VelY(Diyy))
-            bfbuf1 = bfbuf1 + ",  " + Str(Press(Diyy))
+        For ip = 1 To Npoint
+            bfbuf1 = Str(ip) + ",   " + Str(Potent1(ip)) + ",   " + Str(Potent2(ip))
+            bfbuf1 = bfbuf1 + ",  " + Str(VelX(ip)) + ",  " + Str(VelY(ip))
+            bfbuf1 = bfbuf1 + ",  " + Str(Press(ip))
             PrintLine(Kfile, bfbuf1)
             '
             ' 各値の最大値、最小値の計算
@@ -329,15 +327,15 @@ Public Class JWingCal3
             For jj = 1 To 5
                 Select Case jj
                     Case 1
-                        zbuf = Potent1(Diyy)
+                        zbuf = Potent1(ip)
                     Case 2
-                        zbuf = Potent2(Diyy)
+                        zbuf = Potent2(ip)
                     Case 3
-                        zbuf = VelX(Diyy)
+                        zbuf = VelX(ip)
                     Case 4
-                        zbuf = VelY(Diyy)
+                        zbuf = VelY(ip)
                     Case 5
-                        zbuf = Press(Diyy)
+                        zbuf = Press(ip)
                     Case Else
                 End Select
                 Dim jjb As Integer
@@ -345,22 +343,22 @@ Public Class JWingCal3
                 ' below. Kbuf1 holds the node and Kbuf2 the value.
                 jjb = 2 * jj
                 ' The first node seeds both max and min, so the ElseIf cannot miss a minimum.
-                If (Diyy = 1) Then
+                If (ip = 1) Then
                     Kbuf1(jjb - 1) = 1
                     Kbuf2(jjb - 1) = zbuf
                     Kbuf1(jjb) = 1
                     Kbuf2(jjb) = zbuf
                 Else
                     If (zbuf > Kbuf2(jjb - 1)) Then
-                        Kbuf1(jjb - 1) = Diyy
+                        Kbuf1(jjb - 1) = ip
                         Kbuf2(jjb - 1) = zbuf
                     ElseIf (zbuf < Kbuf2(jjb)) Then
-                        Kbuf1(jjb) = Diyy
+                        Kbuf1(jjb) = ip
                         Kbuf2(jjb) = zbuf
                     End If
                 End If
             Next jj
-        Next Diyy
+        Next ip
 
         WriteLine(Kfile, bfbuf2)
 
@@ -371,8 +369,8 @@ Public Class JWingCal3
         WriteLine(Kfile, bfbuf1)
         CalcRes += vbCrLf + bfbuf1
 
-        For Diyy = 1 To 10
-            Select Case Diyy
+        For ip = 1 To 10
+            Select Case ip
                 Case 1
                     bfbuf1 = "速度ポテンシャルmax,  "
                 Case 2
@@ -395,10 +393,10 @@ Public Class JWingCal3
                     bfbuf1 = "圧力min,  "
                 Case Else
             End Select
-            bfbuf1 = bfbuf1 + Str(Kbuf2(Diyy)) + ",  " + Str(Kbuf1(Diyy))
+            bfbuf1 = bfbuf1 + Str(Kbuf2(ip)) + ",  " + Str(Kbuf1(ip))
             PrintLine(Kfile, bfbuf1)
             CalcRes += vbCrLf + bfbuf1
-        Next Diyy
+        Next ip
 
         WriteLine(Kfile, bfbuf2)
 
@@ -430,43 +428,43 @@ Public Class JWingCal3
         WriteLine(Kfile, bfbuf1)
         ' Potential and stream function come from the circle plane, since a conformal map carries
         ' them over unchanged.
-        For Diyy = 1 To Npoint
-            bfbuf1 = Str(Diyy) + ",   " + Str(Potent1(Diyy)) + ",   " + Str(Potent2(Diyy))
-            bfbuf1 = bfbuf1 + ",  " + Str(VelXT(Diyy)) + ",  " + Str(VelYT(Diyy))
-            bfbuf1 = bfbuf1 + ",  " + Str(PressT(Diyy))
+        For ip = 1 To Npoint
+            bfbuf1 = Str(ip) + ",   " + Str(Potent1(ip)) + ",   " + Str(Potent2(ip))
+            bfbuf1 = bfbuf1 + ",  " + Str(VelXT(ip)) + ",  " + Str(VelYT(ip))
+            bfbuf1 = bfbuf1 + ",  " + Str(PressT(ip))
             PrintLine(Kfile, bfbuf1)
             For jj = 1 To 5
                 Select Case jj
                     Case 1
-                        zbuf = Potent1(Diyy)
+                        zbuf = Potent1(ip)
                     Case 2
-                        zbuf = Potent2(Diyy)
+                        zbuf = Potent2(ip)
                     Case 3
-                        zbuf = VelXT(Diyy)
+                        zbuf = VelXT(ip)
                     Case 4
-                        zbuf = VelYT(Diyy)
+                        zbuf = VelYT(ip)
                     Case 5
-                        zbuf = PressT(Diyy)
+                        zbuf = PressT(ip)
                     Case Else
                 End Select
                 Dim jjb As Integer
                 jjb = 2 * jj
-                If (Diyy = 1) Then
+                If (ip = 1) Then
                     Kbuf1(jjb - 1) = 1
                     Kbuf2(jjb - 1) = zbuf
                     Kbuf1(jjb) = 1
                     Kbuf2(jjb) = zbuf
                 Else
                     If (zbuf > Kbuf2(jjb - 1)) Then
-                        Kbuf1(jjb - 1) = Diyy
+                        Kbuf1(jjb - 1) = ip
                         Kbuf2(jjb - 1) = zbuf
                     ElseIf (zbuf < Kbuf2(jjb)) Then
-                        Kbuf1(jjb) = Diyy
+                        Kbuf1(jjb) = ip
                         Kbuf2(jjb) = zbuf
                     End If
                 End If
             Next jj
-        Next Diyy
+        Next ip
 
         WriteLine(Kfile, bfbuf2)
 
@@ -479,8 +477,8 @@ Public Class JWingCal3
         WriteLine(Kfile, bfbuf1)
         CalcRes += vbCrLf + bfbuf1
 
-        For Diyy = 1 To 10
-            Select Case Diyy
+        For ip = 1 To 10
+            Select Case ip
                 Case 1
                     bfbuf1 = "速度ポテンシャルmax,  "
                 Case 2
@@ -503,10 +501,10 @@ Public Class JWingCal3
                     bfbuf1 = "圧力min,  "
                 Case Else
             End Select
-            bfbuf1 = bfbuf1 + Str(Kbuf2(Diyy)) + ",  " + Str(Kbuf1(Diyy))
+            bfbuf1 = bfbuf1 + Str(Kbuf2(ip)) + ",  " + Str(Kbuf1(ip))
             PrintLine(Kfile, bfbuf1)
             CalcRes += vbCrLf + bfbuf1
-        Next Diyy
+        Next ip
 
         WriteLine(Kfile, bfbuf2)
 
@@ -593,21 +591,20 @@ Public Class JWingCal3
         '
         ' 時間差
         '
-        Dim out1, tlimi2 As Single
+        Dim t2 As Single
         '
         ' 日付の境界を超えている場合の判定
         '
-        Dim tlime1, tlimi1 As Single
+        Dim t1, tday As Single
         ' Any change of date counts as exactly one day.
         If date1.Date <> date2.Date Then
-            tlimi1 = 1.0 * 24 * 3600
+            tday = 1.0 * 24 * 3600
         End If
-        tlime1 = 3600 * date1.Hour + 60 * date1.Minute + date1.Second
-        tlime1 = tlime1 + 0.001 * date1.Millisecond
-        tlimi2 = tlimi1 + 3600 * date2.Hour + 60 * date2.Minute + date2.Second
-        tlimi2 = tlimi2 + 0.001 * date2.Millisecond
-        out1 = tlimi2 - tlime1
-        Return out1
+        t1 = 3600 * date1.Hour + 60 * date1.Minute + date1.Second
+        t1 = t1 + 0.001 * date1.Millisecond
+        t2 = tday + 3600 * date2.Hour + 60 * date2.Minute + date2.Second
+        t2 = t2 + 0.001 * date2.Millisecond
+        Return t2 - t1
     End Function
     Private Sub JWingCal3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim tiis, dd, outt As String

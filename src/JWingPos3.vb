@@ -293,11 +293,11 @@ Public Class JWingPos3
 
         Dim str2, dlab As String
         Dim DPIx, DPIy As Single
-        Dim xL, xU As Single
+        Dim dw, dh As Single
         Dim ck3 As CheckState
         dlab = ""
         DPIx = gr.DpiX : DPIy = gr.DpiY
-        xL = JWingCom.Xupper - JWingCom.Xlower : xU = JWingCom.Yupper - JWingCom.Ylower
+        dw = JWingCom.Xupper - JWingCom.Xlower : dh = JWingCom.Yupper - JWingCom.Ylower
         ck3 = Icheckb
         If InitFlag = 0 Then
             If JWingCom.KindSpace = 1 Then
@@ -323,7 +323,7 @@ Public Class JWingPos3
             Label1.Text = JWingCom.Title + vbCrLf + LabBuf + Space(7) + LabBuf2
         End If
         '''''''''''''''''スケール等の指示数字等の描画''''''''''''''
-        JWingCom.DrawScale(DPIx, DPIy, xL, xU, JWingCom.XaxisMin, JWingCom.XaxisMax, JWingCom.YaxisMin, JWingCom.YaxisMax)
+        JWingCom.DrawScale(DPIx, DPIy, dw, dh, JWingCom.XaxisMin, JWingCom.XaxisMax, JWingCom.YaxisMin, JWingCom.YaxisMax)
         ' KindSpace = 1 uses X/Y and any other value uses XT/YT; every step of one draw uses the
         ' same pair.
         If JWingCom.KindSpace = 1 Then

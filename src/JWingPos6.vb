@@ -34,10 +34,10 @@ Public Class JWingPos6
     Private Sub CfileInput2(ByVal fxx As String)
 
         Dim lbuf As String = ""
-        Dim Nbp, k1 As Integer
+        Dim Nbp, nf As Integer
 
-        k1 = FreeFile()
-        FileOpen(k1, fxx, OpenMode.Input)
+        nf = FreeFile()
+        FileOpen(nf, fxx, OpenMode.Input)
 
         Dim headLabel As String
         If KindSpace = 1 Then
@@ -49,25 +49,25 @@ Public Class JWingPos6
         ' Reads field by field until the heading for the current space. If the heading is absent,
         ' Input fails at end of file. The field after the heading is skipped.
         Do
-            Input(k1, lbuf)
+            Input(nf, lbuf)
         Loop While lbuf <> headLabel
-        Input(k1, lbuf)
+        Input(nf, lbuf)
 
-        Dim iMax, j As Integer
+        Dim ip, j As Integer
         Dim dum1, dum2, dum3 As Single
         ' Each node has six fields. Only the fourth and fifth are kept, and Tfp must already hold
         ' 2 * Npoint entries.
-        For iMax = 1 To Npoint
-            j = 2 * iMax - 1
-            Input(k1, Nbp)
-            Input(k1, dum1)
-            Input(k1, dum2)
-            Input(k1, Tfp(j))
-            Input(k1, Tfp(j + 1))
-            Input(k1, dum3)
+        For ip = 1 To Npoint
+            j = 2 * ip - 1
+            Input(nf, Nbp)
+            Input(nf, dum1)
+            Input(nf, dum2)
+            Input(nf, Tfp(j))
+            Input(nf, Tfp(j + 1))
+            Input(nf, dum3)
         Next
 
-        FileClose(k1)
+        FileClose(nf)
 
     End Sub
 
@@ -381,9 +381,9 @@ Public Class JWingPos6
                           ByRef vymin As Single)
 
         Dim i1, itg, k, imx As Integer
-        Dim PI2, ux, uy, vel As Single
+        Dim HalfPai, ux, uy, vel As Single
 
-        PI2 = 1.570796
+        HalfPai = 1.570796
         vecmax = 0.0#
         imx = 0
 
@@ -436,9 +436,9 @@ Public Class JWingPos6
                             End If
                         Else
                             If uy >= 0 Then
-                                Angle(itg) = PI2
+                                Angle(itg) = HalfPai
                             Else
-                                Angle(itg) = -PI2
+                                Angle(itg) = -HalfPai
                             End If
                         End If
 
@@ -457,11 +457,11 @@ Public Class JWingPos6
                           ByRef xdb() As Single, ByRef ydb() As Single)
 
         Dim i1, itg, k, j1 As Integer
-        Dim PI6, ux, uy, vel, ang1, ang2, a1, dx, dy, ddy, Clen As Single
+        Dim BarbAngle, ux, uy, vel, ang1, ang2, a1, dx, dy, ddy, Clen As Single
         Dim pen1 As New Pen(Drawing.Color.Blue)
 
         ' 2.618 is about 5pi/6 (150 degrees), so each barb points back 30 degrees off the shaft.
-        PI6 = 2.618
+        BarbAngle = 2.618
         ' The fastest node gets a shaft of Cvector * slen data units, and other nodes scale
         ' linearly. If vecmax is 0, every Vector is 0, so the Vector > 0 test below means no
         ' vector is drawn.
@@ -495,9 +495,9 @@ Public Class JWingPos6
                         For j1 = 1 To 2
                             '片方の矢印
                             If j1 = 1 Then
-                                ang2 = ang1 + PI6
+                                ang2 = ang1 + BarbAngle
                             Else
-                                ang2 = ang1 - PI6
+                                ang2 = ang1 - BarbAngle
                             End If
                             a1 = dx + vel * Cos(ang2) : ddy = dy + vel * Sin(ang2)
                             XYCalc2(a1, ddy)
@@ -721,19 +721,19 @@ Public Class JWingPos6
 
                             '---- 現在の再描画 ------
 
-                            Dim w0, w1 As Integer
-                            Dim k00, k01 As Single
-                            k00 = Xmove + Xm1 - Xm0
-                            k01 = Ymove + Ym1 - Ym0
+                            Dim wg, hg As Integer
+                            Dim xg1, yg1 As Single
+                            xg1 = Xmove + Xm1 - Xm0
+                            yg1 = Ymove + Ym1 - Ym0
 
                             Dim gr0 As Graphics
                             gr0 = PictureBox1.CreateGraphics
 
-                            w0 = DrawRatio * PicImage.Width
-                            w1 = DrawRatio * PicImage.Height
+                            wg = DrawRatio * PicImage.Width
+                            hg = DrawRatio * PicImage.Height
                             gr0.Clear(Color.White)
 
-                            gr0.DrawImage(PicImage, k00, k01, w0, w1)
+                            gr0.DrawImage(PicImage, xg1, yg1, wg, hg)
                             gr0.Dispose()
 
                         End If
@@ -750,7 +750,7 @@ Public Class JWingPos6
         If e.Button = MouseButtons.Left Then
             Dim gr As Graphics
             Dim k, k01 As Integer
-            Dim k0, k02, k03, k13 As Single
+            Dim xh1, yh1, xh2, yh2 As Single
             Dim NmagBuf() As Integer
             gr = PictureBox1.CreateGraphics
 
@@ -758,15 +758,15 @@ Public Class JWingPos6
 
             DrawFocusRect(gr)
 
-            k0 = Xmouse(1) : k02 = Ymouse(1)
-            k03 = Xmouse(2) : k13 = Ymouse(2)
+            xh1 = Xmouse(1) : yh1 = Ymouse(1)
+            xh2 = Xmouse(2) : yh2 = Ymouse(2)
 
             If MsgBox("選択領域を拡大しますか？", MsgBoxStyle.YesNo, "画像の拡大") = MsgBoxResult.Yes Then
 
                 ' Same conversion as for right-click: the corners must be in unscaled bitmap
                 ' pixels before MouseCalc2.
-                Xmouse(1) = (k0 - Xmove) / DrawRatio : Xmouse(2) = (k03 - Xmove) / DrawRatio
-                Ymouse(1) = (k02 - Ymove) / DrawRatio : Ymouse(2) = (k13 - Ymove) / DrawRatio
+                Xmouse(1) = (xh1 - Xmove) / DrawRatio : Xmouse(2) = (xh2 - Xmove) / DrawRatio
+                Ymouse(1) = (yh1 - Ymove) / DrawRatio : Ymouse(2) = (yh2 - Ymove) / DrawRatio
                 MouseCalc2()
 
                 Dim k1, k2 As Integer
@@ -824,13 +824,13 @@ Public Class JWingPos6
 
     Private Sub PictureBox1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseWheel
 
-        Dim w0, w1 As Integer
-        Dim k0, k1 As Integer
+        Dim wg, hg As Integer
+        Dim xw0, yw0 As Integer
         Dim DRnew As Single
 
         If e.Delta = 0 Then
         Else
-            k0 = e.X - Xmove : k1 = e.Y - Ymove
+            xw0 = e.X - Xmove : yw0 = e.Y - Ymove
 
             Dim gr0 As Graphics
             gr0 = PictureBox1.CreateGraphics
@@ -844,11 +844,11 @@ Public Class JWingPos6
             ' Zooms about the cursor, so the bitmap pixel under the pointer stays put. With e.X =
             ' 300 and Xmove = 0, zooming in gives Xmove = 300 - 1.1 * 300 = -30. One notch in and
             ' one out leaves DrawRatio at 0.99, not 1.
-            Xmove = e.X - DRnew * k0 : Ymove = e.Y - DRnew * k1
-            w0 = DrawRatio * PicImage.Width
-            w1 = DrawRatio * PicImage.Height
+            Xmove = e.X - DRnew * xw0 : Ymove = e.Y - DRnew * yw0
+            wg = DrawRatio * PicImage.Width
+            hg = DrawRatio * PicImage.Height
             gr0.Clear(Color.White)
-            gr0.DrawImage(PicImage, Xmove, Ymove, w0, w1)
+            gr0.DrawImage(PicImage, Xmove, Ymove, wg, hg)
             gr0.Dispose()
 
         End If

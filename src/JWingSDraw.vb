@@ -176,17 +176,17 @@ Public Class JWingSDraw
 
     Private Sub ReDrawExe()
         Dim gr As Graphics
-        Dim Width As Integer
-        Dim Height As Integer
+        Dim wg As Integer
+        Dim hg As Integer
         gr = Graphics.FromImage(PictureBox1.Image)
         gr.Clear(Color.White)
         DrawExecute(gr)
         gr.Dispose()
         gr = PictureBox1.CreateGraphics()
-        Width = DrawRatio * PicImage.Width()
-        Height = DrawRatio * PicImage.Height()
+        wg = DrawRatio * PicImage.Width()
+        hg = DrawRatio * PicImage.Height()
         gr.Clear(Color.White)
-        gr.DrawImage(PicImage, Xmove, Ymove, Width, Height)
+        gr.DrawImage(PicImage, Xmove, Ymove, wg, hg)
         gr.Dispose()
         Application.DoEvents()
     End Sub
@@ -215,11 +215,11 @@ Public Class JWingSDraw
     Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
         '中ボタン移動
         If e.Button = MouseButtons.Middle Then
-            Dim AA As Integer = 5
+            Dim mousealert As Integer = 5
             ' Redraws only after the pointer has moved more than 5 pixels from both the drag start
             ' and the last drawn position, which limits how often the picture is cleared and
             ' redrawn.
-            If (Math.Abs(e.X - Xm0) > AA Or Math.Abs(e.Y - Ym0) > AA) And (Math.Abs(e.X - Xm1) > AA Or Math.Abs(e.Y - Ym1) > AA) Then
+            If (Math.Abs(e.X - Xm0) > mousealert Or Math.Abs(e.Y - Ym0) > mousealert) And (Math.Abs(e.X - Xm1) > mousealert Or Math.Abs(e.Y - Ym1) > mousealert) Then
                 '描画領域内なら
                 If (e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height) Then
                     '終点
@@ -227,8 +227,8 @@ Public Class JWingSDraw
                     Ym1 = e.Y
                     '移動
                     Dim gr As Graphics
-                    Dim Width As Integer
-                    Dim Height As Integer
+                    Dim wg As Integer
+                    Dim hg As Integer
                     Dim XmW As Single
                     Dim YmW As Single
                     ' This is a preview offset only. Xmove and Ymove change when the button is
@@ -237,10 +237,10 @@ Public Class JWingSDraw
                     YmW = Ymove + Ym1 - Ym0
 
                     gr = PictureBox1.CreateGraphics()
-                    Width = DrawRatio * PicImage.Width()
-                    Height = DrawRatio * PicImage.Height()
+                    wg = DrawRatio * PicImage.Width()
+                    hg = DrawRatio * PicImage.Height()
                     gr.Clear(Color.White)
-                    gr.DrawImage(PicImage, XmW, YmW, Width, Height)
+                    gr.DrawImage(PicImage, XmW, YmW, wg, hg)
                     gr.Dispose()
                 End If
             End If
@@ -257,8 +257,8 @@ Public Class JWingSDraw
     End Sub
 
     Private Sub PictureBox1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseWheel
-        Dim Width As Integer
-        Dim Height As Integer
+        Dim wg As Integer
+        Dim hg As Integer
         Dim Xfw As Integer
         Dim Yfw As Integer
         Dim Ratio As Single
@@ -280,10 +280,10 @@ Public Class JWingSDraw
             Xmove = e.X - Ratio * Xfw
             Ymove = e.Y - Ratio * Yfw
 
-            Width = DrawRatio * PicImage.Width()
-            Height = DrawRatio * PicImage.Height()
+            wg = DrawRatio * PicImage.Width()
+            hg = DrawRatio * PicImage.Height()
             gr.Clear(Color.White)
-            gr.DrawImage(PicImage, Xmove, Ymove, Width, Height)
+            gr.DrawImage(PicImage, Xmove, Ymove, wg, hg)
             gr.Dispose()
         End If
 
