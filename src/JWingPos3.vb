@@ -9,7 +9,7 @@ Public Class JWingPos3
 
     Dim PicImage As Bitmap                 '開始画像の読込み
     Dim LabBuf, LabBuf2 As String
-    Dim Icheckb, InitFlag, KmouseDrag As Integer
+    Dim InitFlag, KmouseDrag As Integer
     Dim Num1, Num2 As Integer
     Dim DrawRatio As Single
     Dim Xm0, Ym0, Xm1, Ym1, Xmb, Ymb, Xmove, Ymove As Single
@@ -294,11 +294,9 @@ Public Class JWingPos3
         Dim str2, dlab As String
         Dim DPIx, DPIy As Single
         Dim dw, dh As Single
-        Dim ck3 As CheckState
         dlab = ""
         DPIx = gr.DpiX : DPIy = gr.DpiY
         dw = JWingCom.Xupper - JWingCom.Xlower : dh = JWingCom.Yupper - JWingCom.Ylower
-        ck3 = Icheckb
         If InitFlag = 0 Then
             If JWingCom.KindSpace = 1 Then
                 Call JWingCom.AxisCheck(JWingCom.KE1, JWingCom.KE2, JWingCom.XaxisMin, JWingCom.XaxisMax, JWingCom.YaxisMin, JWingCom.YaxisMax, JWingCom.X, JWingCom.Y)
@@ -1449,8 +1447,6 @@ Public Class JWingPos3
 
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
 
-        Dim msgbtn As MsgBoxStyle
-        Dim msgresult As MsgBoxResult
         Dim kpb(), kk, kpa, kp1, kp2 As Integer
         Dim Xr1, Yr1, Xr2, Yr2 As Single
 
@@ -1460,9 +1456,7 @@ Public Class JWingPos3
             Call JWingCom.DrawFocusRect(gr2)
             Xr1 = JWingCom.Xmouse(1) : Yr1 = JWingCom.Ymouse(1)
             Xr2 = JWingCom.Xmouse(2) : Yr2 = JWingCom.Ymouse(2)
-            msgbtn = MsgBoxStyle.YesNo
-            msgresult = MsgBox("選択領域を拡大しますか？", msgbtn, "画像の拡大")
-            If msgresult = MsgBoxResult.Yes Then
+            If MsgBox("選択領域を拡大しますか？", MsgBoxStyle.YesNo, "画像の拡大") = MsgBoxResult.Yes Then
                 ' Converts the rectangle back to unscaled image pixels in the same way.
                 JWingCom.Xmouse(1) = (Xr1 - Xmove) / DrawRatio : JWingCom.Ymouse(1) = (Yr1 - Ymove) / DrawRatio
                 JWingCom.Xmouse(2) = (Xr2 - Xmove) / DrawRatio : JWingCom.Ymouse(2) = (Yr2 - Ymove) / DrawRatio
@@ -1480,8 +1474,7 @@ Public Class JWingPos3
                     Call JWingCom.ElemSearch2(JWingCom.KE1, JWingCom.KE2, JWingCom.XT, JWingCom.YT)
                 End If
                 If JWingCom.KE1 < 1 Then        '拡大対象なし
-                    msgbtn = MsgBoxStyle.OkOnly
-                    msgresult = MsgBox("拡大する要素がありません！", msgbtn, "操作エラー")
+                    MsgBox("拡大する要素がありません！", MsgBoxStyle.OkOnly, "操作エラー")
                     JWingCom.KE1 = kp1 : JWingCom.KE2 = kp2
                     For kk = kp1 To kp2
                         JWingCom.KdrawElem(kk) = kpb(kk)
@@ -1493,7 +1486,6 @@ Public Class JWingPos3
             If kpa = 0 Then
                 Call ReDrawExe()
             Else
-                Icheckb = -1
                 ' InitFlag = 0 makes the value range and header follow the zoomed elements.
                 KmouseDrag = 0 : InitFlag = 0
                 PicImage.Dispose() : PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
@@ -1536,16 +1528,14 @@ Public Class JWingPos3
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         '''''''''''印刷処理の実行''''''''''''''''''''''''''
         Dim gf As Graphics = e.Graphics
-        Dim ypos As Integer
         Dim Labelfont As New Font("ＭＳ ゴシック", 12)  '指示数字の読込
         Dim xylabelfont As New Font("ＭＳ ゴシック", 10)
         Dim brush1 As Brush = New SolidBrush(Color.Black)
         gf.DrawString(JWingCom.Title, Labelfont, brush1, 20, 20)
         gf.DrawString(LabBuf, xylabelfont, brush1, 20, 40)
-        ypos = 40 : ypos = ypos + 20
         ' Prints the unscaled image stretched to 720×450 whatever the picture size; screen zoom
         ' and pan are not included.
-        gf.DrawImage(PictureBox1.Image, 20, ypos, 720, 450)
+        gf.DrawImage(PictureBox1.Image, 20, 60, 720, 450)
         Labelfont.Dispose() : xylabelfont.Dispose() : brush1.Dispose()
     End Sub
 

@@ -141,9 +141,7 @@ Public Class JWingPos6
             VectorCalc(KE1, KE2, vecmax1, vxmaxb, vxminb, vymaxb, vyminb)
             VecMaxb = vecmax1
 
-            Dim smax As String = "作画範囲の最大速度＝"
-            Dim labVel As String = "速度ベクトル図      " + smax + Str(vecmax1)
-            LabBuf = labVel
+            LabBuf = "速度ベクトル図      作画範囲の最大速度＝" + Str(vecmax1)
             Label1.Text = Title + vbCrLf + LabBuf + Space(7) + LabBuf2
 
         End If
@@ -828,8 +826,7 @@ Public Class JWingPos6
         Dim xw0, yw0 As Integer
         Dim DRnew As Single
 
-        If e.Delta = 0 Then
-        Else
+        If e.Delta <> 0 Then
             xw0 = e.X - Xmove : yw0 = e.Y - Ymove
 
             Dim gr0 As Graphics
@@ -866,14 +863,11 @@ Public Class JWingPos6
         Dim Font2 As New Font("ＭＳ ゴシック", 10)
         Dim Brush1 As Brush = New SolidBrush(Color.Black)
 
-        Dim i As Integer
         gr.DrawString(Title, Font1, Brush1, 20, 20)
         gr.DrawString(LabBuf, Font2, Brush1, 20, 40)
 
-        i = 40 : i += 20
-
         ' Prints the bitmap at a fixed 600 by 450, below the title at y 20 and the label at y 40.
-        gr.DrawImage(PictureBox1.Image, 20, i, 600, 450)
+        gr.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
         Font1.Dispose() : Font2.Dispose() : Brush1.Dispose()
 
     End Sub
