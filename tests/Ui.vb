@@ -78,7 +78,7 @@ Friend Module Ui
         Return Nothing
     End Function
 
-    ''' <summary>The example of the build issue: sets the spec and meshes it from the menu, answering No to saving.</summary>
+    ''' <summary>The example: sets the spec and meshes it from the menu, answering No to saving.</summary>
     Friend Sub Mesh(ByVal menu As JWingMenu)
         Title = "例題" : RC = 1 : XC2 = -0.1 : YC2 = 0.1 : NCalS = 5 : NX = 20
         Run(AddressOf menu.MenuItem13.PerformClick, DialogResult.No)
