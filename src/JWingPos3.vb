@@ -26,15 +26,15 @@ Public Class JWingPos3
     ''' </summary>
     Dim Knum(3), Ksnum(3), Ksnumb(2), Kstd() As Integer
     ''' <summary>
-    ''' Xbuf/Ybuf are the corner pixels and Xdumy/Ydumy the corner model coordinates.
+    ''' Xbuf/Ybuf are the corner pixels and Xtri/Ytri the corner model coordinates.
     ''' </summary>
-    Dim Xbuf(3), Xdumy(3), Xside(3), Xsideb(2) As Single
-    Dim Ybuf(3), Ydumy(3), Yside(3), Ysideb(2) As Single
+    Dim Xbuf(3), Xtri(3), Xside(3), Xsideb(2) As Single
+    Dim Ybuf(3), Ytri(3), Yside(3), Ysideb(2) As Single
     Dim Zmax, Zmin As Single
     ''' <summary>
-    ''' Zdumy holds the corner values; Zstd holds the level values and Kstd their colour indices.
+    ''' Ztri holds the corner values; Zstd holds the level values and Kstd their colour indices.
     ''' </summary>
-    Dim Zdumy(3), Zstd() As Single
+    Dim Ztri(3), Zstd() As Single
 
     Private Sub JWingPos3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         ' With KeyPreview set on the form, Esc arrives here while the picture has focus. The
@@ -175,7 +175,7 @@ Public Class JWingPos3
             If k <> kc Then
                 ' ichk is the first other corner below the level; in this case the two other
                 ' corners lie on opposite sides.
-                If Zdumy(k) < Zstd(idiv) Then
+                If Ztri(k) < Zstd(idiv) Then
                     ichk = k : Exit For
                 End If
             End If
@@ -405,7 +405,7 @@ Public Class JWingPos3
         kcc = 1
         For k = 1 To 2
             For kn = k + 1 To 3
-                If Zdumy(k) <> Zdumy(kn) Then
+                If Ztri(k) <> Ztri(kn) Then
                     kcc = 0 : Exit For
                 End If
             Next kn
@@ -414,7 +414,7 @@ Public Class JWingPos3
         ' When all three corner values are equal, no level crosses the triangle. It is painted
         ' whole in one colour or, without fill, outlined only when it lies exactly on a level.
         If kcc > 0 Then   'between isodasen
-            If Zdumy(1) = Zstd(kstart) Then
+            If Ztri(1) = Zstd(kstart) Then
                 kc0 = 1
             Else
                 kc0 = 0
@@ -448,16 +448,16 @@ Public Class JWingPos3
                 Else
                     k2 = 1
                 End If
-                If Zdumy(k1) <> Zdumy(k2) Then
+                If Ztri(k1) <> Ztri(k2) Then
                     '------cross of isodasen------
-                    z0 = Zstd(kst) - Zdumy(k1) : z1 = Zstd(kst) - Zdumy(k2)
+                    z0 = Zstd(kst) - Ztri(k1) : z1 = Zstd(kst) - Ztri(k2)
                     ' A product of zero or less means the level lies between the two end values,
                     ' ends included. A level equal to a corner value is therefore found on both
                     ' edges meeting at that corner, which produces the duplicate points handled at
                     ' 630 and by CP3Prep.
                     If z0 * z1 <= 0 Then
                         k2b = k2b + 1 : Ksnum(k2b) = k1
-                        ad1 = Math.Abs(Zdumy(k1) - Zdumy(k2))
+                        ad1 = Math.Abs(Ztri(k1) - Ztri(k2))
                         ' ad1 is never zero here because edges with equal end values were skipped
                         ' above. absZ is the fraction along the edge from corner k1. For example,
                         ' values 2 and 6 with level 3 give absZ = 0.25, so the point is 0.75 of
@@ -512,7 +512,7 @@ Public Class JWingPos3
                                 ' below the level. If it is higher, the lower part is the
                                 ' quadrilateral on the far side; otherwise it is the tip triangle
                                 ' at that corner.
-                                If Zdumy(kc) > Zstd(kst) Then
+                                If Ztri(kc) > Zstd(kst) Then
                                     Call QuadRangle2(gr, ks1, ks2, kc, colorx)
                                 Else
                                     Call TriAngle(gr, kc, colorx)
@@ -682,20 +682,20 @@ Public Class JWingPos3
                         ByRef xdb() As Single, ByRef ydb() As Single)
 
         Dim kk, kn, kstart, kend, ksc, kc As Integer
-        Dim z0, dz, ztemp, xbar, ybar, zbar, ydum, dypix, x0, ypixstart, Cmuragen, zmx, zmn As Single
-        Dim lhex, Xmin, ypix, Xmaxx, Xinterval, ypixb As Single
+        Dim dz, ztemp, xbar, ybar, zbar, ydum, dypix, x0, ypixstart, quarter, zmx, zmn As Single
+        Dim xlab, xleg2, ypix, xleg1, ylab, ypixb As Single
         Dim LabelStr As String
         Dim colorx As Color
         Dim axfont As New Font("ＭＳ ゴシック", 9)
 
         ' The legend strip spans Xupper+35 to Xupper+75, with labels from Xupper+80, inside the
         ' 170 px that DrawAreaSet keeps free on the right.
-        dz = z2 - z1 : z0 = dz / ndiv : Xmaxx = JWingCom.Xupper + 35
-        Xmin = Xmaxx + 40 : lhex = Xmin + 5 : ybar = JWingCom.Ylower
+        dz = z2 - z1 : xleg1 = JWingCom.Xupper + 35
+        xleg2 = xleg1 + 40 : xlab = xleg2 + 5 : ybar = JWingCom.Ylower
         ' With more than 20 levels each band is 1 px, so the legend is ndiv pixels tall. For
         ' example, 10 levels give 20 px bands, 200 px in all.
         dypix = 20 : If ndiv > 20 Then dypix = 1
-        Xinterval = 4 : ypix = ybar + dypix * ndiv
+        ylab = 4 : ypix = ybar + dypix * ndiv
         For kk = 0 To ndiv
             If kk < ndiv Then
                 ' The last level is set to z2 directly, so it matches the requested maximum
@@ -710,7 +710,7 @@ Public Class JWingPos3
             Call ColorSet(Kstd(kk), colorx)
             Dim pen1 As New Pen(colorx)
             If kk = 0 Then
-                gr.DrawLine(pen1, Xmaxx, ypix, Xmin, ypix)
+                gr.DrawLine(pen1, xleg1, ypix, xleg2, ypix)
             Else
                 ' ypix starts at the bottom and moves up. Band kk lies between the previous and
                 ' current ypix and uses Kstd(kk), the same colour ElemDraw gives the band just
@@ -718,19 +718,19 @@ Public Class JWingPos3
                 ypix = ypix - dypix
                 'カラーの四角形を描画
                 If JWingCom.Kcolorfill > 0 Then
-                    JWingCom.Xdraw(1) = Xmaxx : JWingCom.Xdraw(2) = Xmin
-                    JWingCom.Xdraw(3) = Xmin : JWingCom.Xdraw(4) = Xmaxx
+                    JWingCom.Xdraw(1) = xleg1 : JWingCom.Xdraw(2) = xleg2
+                    JWingCom.Xdraw(3) = xleg2 : JWingCom.Xdraw(4) = xleg1
                     JWingCom.Ydraw(1) = ypix : JWingCom.Ydraw(2) = ypix
                     JWingCom.Ydraw(3) = ypixb : JWingCom.Ydraw(4) = ypixb
                     JWingCom.PaintExe(gr, 4, colorx, 0)
                 Else
-                    gr.DrawLine(pen1, Xmaxx, ypix, Xmin, ypix)
+                    gr.DrawLine(pen1, xleg1, ypix, xleg2, ypix)
                 End If
             End If
             '''''''''''等値線の数値表示'''''''''''''''''''''''''
             If ndiv < 21 Or kk = 0 Or kk = 64 Or kk = 128 Or kk = 192 Or kk = 256 Then
-                LabelStr = Str(ztemp) : ypixstart = ypix - Xinterval
-                gr.DrawString(LabelStr, axfont, Brushes.Black, lhex, ypixstart)
+                LabelStr = Str(ztemp) : ypixstart = ypix - ylab
+                gr.DrawString(LabelStr, axfont, Brushes.Black, xlab, ypixstart)
             End If
             ypixb = ypix
             pen1.Dispose()
@@ -740,9 +740,9 @@ Public Class JWingPos3
             If JWingCom.KdrawElem(kn) > 0 Then
                 xbar = 0 : ybar = 0 : zbar = 0
                 For kk = 1 To 4                     '要素節点の取り込み
-                    Cmuragen = 1 / 4 : ksc = JWingCom.NNelem(kn, kk)
-                    xbar = xbar + Cmuragen * xdb(ksc) : ybar = ybar + Cmuragen * ydb(ksc)
-                    zbar = zbar + Cmuragen * JWingCom.Tfp(ksc)
+                    quarter = 1 / 4 : ksc = JWingCom.NNelem(kn, kk)
+                    xbar = xbar + quarter * xdb(ksc) : ybar = ybar + quarter * ydb(ksc)
+                    zbar = zbar + quarter * JWingCom.Tfp(ksc)
                     If kk = 1 Then
                         zmx = JWingCom.Tfp(ksc) : zmn = zmx
                     ElseIf JWingCom.Tfp(ksc) < zmn Then
@@ -785,7 +785,7 @@ Public Class JWingPos3
                     If kstart >= 0 Then
                         ' Corners are converted to pixels once per triangle, so all crossing
                         ' points are computed in pixels.
-                        For kc = 1 To 3 : x0 = Xdumy(kc) : ydum = Ydumy(kc)
+                        For kc = 1 To 3 : x0 = Xtri(kc) : ydum = Ytri(kc)
                             Call JWingCom.XYCalc2(x0, ydum) : Xbuf(kc) = x0 : Ybuf(kc) = ydum
                         Next kc
                         Call ElemDraw(gr, kstart, kend, ndiv, zmx, zmn) '作画処理へ
@@ -807,7 +807,7 @@ Public Class JWingPos3
 
         ich = 0
         For k = 1 To 3
-            If Zdumy(k) > Zstd(idiv) Then
+            If Ztri(k) > Zstd(idiv) Then
                 ich = ich + 1
                 If ich = 1 Then ichmax = k Else ichmin = k
             End If
@@ -848,11 +848,11 @@ Public Class JWingPos3
 
         For k = 1 To 3
             If k = 1 Then
-                zmn = Zdumy(1) : zmx = Zdumy(1)
-            ElseIf Zdumy(k) < zmn Then
-                zmn = Zdumy(k)
-            ElseIf Zdumy(k) > zmx Then
-                zmx = Zdumy(k)
+                zmn = Ztri(1) : zmx = Ztri(1)
+            ElseIf Ztri(k) < zmn Then
+                zmn = Ztri(k)
+            ElseIf Ztri(k) > zmx Then
+                zmx = Ztri(k)
             End If
         Next k
 
@@ -1275,8 +1275,8 @@ Public Class JWingPos3
         Dim k, k0 As Integer
 
         For k = 1 To 3
-            k0 = Knum(k) : Xdumy(k) = xdb(k0) : Ydumy(k) = ydb(k0)
-            Zdumy(k) = JWingCom.Tfp(k0)
+            k0 = Knum(k) : Xtri(k) = xdb(k0) : Ytri(k) = ydb(k0)
+            Ztri(k) = JWingCom.Tfp(k0)
         Next k
 
     End Sub
@@ -1296,7 +1296,7 @@ Public Class JWingPos3
         Next k
         For k = 1 To 2
             If k <> kc Then
-                If Zdumy(k) < Zdumy(kc) Then
+                If Ztri(k) < Ztri(kc) Then
                     icc = 1 : Exit Sub
                 Else
                     icc = 0 : Exit Sub
