@@ -1031,8 +1031,8 @@ Public Class JWingPos3
     ''' </summary>
     Private Sub RangeCalc(ByVal k1 As Integer, ByVal k2 As Integer)
 
-        Dim k, kc, kk As Single
-        Dim Fp1 As Single
+        Dim k, kc, kk As Integer
+        Dim Fp1 As Integer
 
         kc = 0
         For k = k1 To k2
@@ -1114,26 +1114,26 @@ Public Class JWingPos3
 
     ''' <summary>
     ''' Circles the maximum node Num2 when KcontourPoint &gt; 0 and the picked node when KmousePoint
-    ''' &gt; 0, each with a value label. The circle radius Kr is 8.
+    ''' &gt; 0, each with a value label. The circle radius R is 8.
     ''' </summary>
     Private Sub SpecPointDisp(ByRef gr As Graphics, ByRef xdb() As Single, ByRef ydb() As Single)
 
-        Dim KD As String
-        Dim ke0, no, kh, krel, kker2, k0 As Integer
+        Dim label0 As String
+        Dim ke0, no, kh, kupMax, kupPick, k0 As Integer
         Dim x0, y0 As Single
-        Dim xb, yb, xbar, ybar, dx, dy, z1, z2, Kr, zbar, zb As Single
+        Dim xb, yb, xbar, ybar, dx, dy, z1, z2, R, zbar, zb As Single
 
         Dim pen1 As New Pen(Color.Purple)
         pen1.Width = 3
         ke0 = Num2 : zbar = Zmax
-        KD = "最大" : xbar = 0.5 * (JWingCom.XaxisMax + JWingCom.XaxisMin)
+        label0 = "最大" : xbar = 0.5 * (JWingCom.XaxisMax + JWingCom.XaxisMin)
         ybar = 0.5 * (JWingCom.YaxisMax + JWingCom.YaxisMin)
         Call JWingCom.XYCalc2(xbar, ybar)
-        Kr = 8
+        R = 8
 
         If JWingCom.KcontourPoint > 0 Then
             x0 = xdb(ke0) : y0 = ydb(ke0) : Call JWingCom.XYCalc2(x0, y0)
-            z1 = 2 * Kr : gr.DrawEllipse(pen1, x0 - Kr, y0 - Kr, z1, z1)
+            z1 = 2 * R : gr.DrawEllipse(pen1, x0 - R, y0 - R, z1, z1)
             ' A pick on the maximum node is dropped so the node is not labelled twice.
             If JWingCom.KmousePoint = ke0 Then
                 JWingCom.KmousePoint = 0
@@ -1154,21 +1154,21 @@ Public Class JWingPos3
                         kh = 1
                         If dy = 0 Then
                             If y0 < ybar Then
-                                krel = 1 : kker2 = -1
+                                kupMax = 1 : kupPick = -1
                             Else
-                                krel = -1 : kker2 = +1
+                                kupMax = -1 : kupPick = +1
                             End If
                         ElseIf dy > 0 Then
-                            krel = 1 : kker2 = -1
+                            kupMax = 1 : kupPick = -1
                         Else
-                            krel = -1 : kker2 = +1
+                            kupMax = -1 : kupPick = +1
                         End If
                     End If
                 End If
             End If
         End If
         If JWingCom.KcontourPoint > 0 Then   'カーソル近傍の場合
-            x0 = x0 - Kr
+            x0 = x0 - R
             ' Near the right edge the label is pulled left, assuming about 7 px per character plus
             ' 4 for the prefix. For example, Str(12.5) is " 12.5" (5 characters), so x is at most
             ' Xupper − 63.
@@ -1181,23 +1181,23 @@ Public Class JWingPos3
                 ' Without a nearby pick, a marker in the upper half gets its label above the
                 ' circle; otherwise the label goes below.
                 If y0 < ybar Then
-                    krel = 1
+                    kupMax = 1
                 Else
-                    krel = -1
+                    kupMax = -1
                 End If
             End If
-            If krel = 1 Then
-                y0 = y0 - 2 * Kr - 10
+            If kupMax = 1 Then
+                y0 = y0 - 2 * R - 10
             Else
-                y0 = y0 + 2 * Kr
+                y0 = y0 + 2 * R
             End If
-            KD = KD & Str(zbar)
-            Call JWingCom.DrawNodeVar(gr, KD, x0, y0)
+            label0 = label0 & Str(zbar)
+            Call JWingCom.DrawNodeVar(gr, label0, x0, y0)
         End If
         If JWingCom.KmousePoint > 0 Then
-            dx = 2 * Kr
-            gr.DrawEllipse(pen1, xb - Kr, yb - Kr, dx, dx)
-            xb = xb - Kr
+            dx = 2 * R
+            gr.DrawEllipse(pen1, xb - R, yb - R, dx, dx)
+            xb = xb - R
             If JWingCom.Xupper - xb < 121 Then
                 k0 = Len(Str(zb))
                 z2 = JWingCom.Xupper - 7 * k0
@@ -1205,18 +1205,18 @@ Public Class JWingPos3
             End If
             If kh = 0 Then
                 If yb < ybar Then
-                    kker2 = 1
+                    kupPick = 1
                 Else
-                    kker2 = -1
+                    kupPick = -1
                 End If
             End If
-            If kker2 = 1 Then
-                yb = yb - 2 * Kr - 10
+            If kupPick = 1 Then
+                yb = yb - 2 * R - 10
             Else
-                yb = yb + 2 * Kr
+                yb = yb + 2 * R
             End If
-            KD = Str(zb)
-            Call JWingCom.DrawNodeVar(gr, KD, xb, yb)
+            label0 = Str(zb)
+            Call JWingCom.DrawNodeVar(gr, label0, xb, yb)
         End If
         pen1.Dispose()
 
