@@ -187,29 +187,29 @@ Public Class Elem2DDraw
 	''' it. Corners are sorted first so the width and height are never negative.
 	''' </summary>
 	Private Sub DrawFocusRect2()
-		Dim xorigin As Point, R2 As Point
+		Dim ptUL As Point, ptDR As Point
 		Dim r As Rectangle
 
 		If JWingCom.Xmouse(1) <= JWingCom.Xmouse(2) Then
-			xorigin.X = JWingCom.Xmouse(1)
-			R2.X = JWingCom.Xmouse(2)
+			ptUL.X = JWingCom.Xmouse(1)
+			ptDR.X = JWingCom.Xmouse(2)
 		Else
-			xorigin.X = JWingCom.Xmouse(2)
-			R2.X = JWingCom.Xmouse(1)
+			ptUL.X = JWingCom.Xmouse(2)
+			ptDR.X = JWingCom.Xmouse(1)
 		End If
 		If JWingCom.Ymouse(1) <= JWingCom.Ymouse(2) Then
-			xorigin.Y = JWingCom.Ymouse(1)
-			R2.Y = JWingCom.Ymouse(2)
+			ptUL.Y = JWingCom.Ymouse(1)
+			ptDR.Y = JWingCom.Ymouse(2)
 		Else
-			xorigin.Y = JWingCom.Ymouse(2)
-			R2.Y = JWingCom.Ymouse(1)
+			ptUL.Y = JWingCom.Ymouse(2)
+			ptDR.Y = JWingCom.Ymouse(1)
 		End If
-		xorigin = PictureBox1.PointToScreen(xorigin)
-		R2 = PictureBox1.PointToScreen(R2)
-		r.X = xorigin.X
-		r.Y = xorigin.Y
-		r.Width = R2.X - xorigin.X
-		r.Height = R2.Y - xorigin.Y
+		ptUL = PictureBox1.PointToScreen(ptUL)
+		ptDR = PictureBox1.PointToScreen(ptDR)
+		r.X = ptUL.X
+		r.Y = ptUL.Y
+		r.Width = ptDR.X - ptUL.X
+		r.Height = ptDR.Y - ptUL.Y
 		ControlPaint.DrawReversibleFrame(r, Color.DarkGray, FrameStyle.Dashed)
 	End Sub
 
